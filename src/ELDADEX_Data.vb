@@ -984,20 +984,6 @@ Public Class ELDADEX_Data
         End If
     End Function
 
-    Public Declare Auto Function GetPrivateProfileString Lib "kernel32.dll" Alias _
-    "GetPrivateProfileString" (ByVal lpAppName As String, ByVal lpKeyName As String, _
-    ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, _
-    ByVal lpFileName As String) As Integer
-
-    ''' <summary>
-    ''' Aliased explicitly to the W entry point so the byte buffer receives UTF-16, which the
-    ''' decoding loop in ReadKBDList expects.
-    ''' </summary>
-    Public Declare Auto Function GetPrivateProfileStringB Lib "kernel32.dll" Alias _
-    "GetPrivateProfileStringW" (ByVal lpAppName As String, ByVal lpKeyName As String, _
-    ByVal lpDefault As String, ByVal lpReturnedString() As Byte, ByVal nSize As Integer, _
-    ByVal lpFileName As String) As Integer
-
 #Region "Value Format Functions"
     ''' <summary>
     ''' Offset is absolute, so Offset - Start is the array index of the first of eight bytes, read

@@ -510,7 +510,7 @@ Public Class Form1
         For Each cntrl In Controls
             ' Panels are matched by exact type name, so a derived panel type would not be
             ' connected. Only top-level form controls are checked.
-            If StrComp(cntrl.GetType.Name.ToLower, "wndpanelpmdgpanel") = 0 Then
+            If StrComp(cntrl.GetType.Name.ToLower, "wndpaneleldadexpanel") = 0 Then
                 Dim wpmp As WndPanelELDADEXPanel
                 wpmp = cntrl
                 wpmp.ELDADEX = PM
@@ -521,7 +521,7 @@ Public Class Form1
             'In case of data panels and command panel have to access by name
             'since e.g. there might be more than one data panel, this way
             'I can access them by tag
-            If StrComp(cntrl.GetType.Name.ToLower, "wndpanelpmdgdata") = 0 Then
+            If StrComp(cntrl.GetType.Name.ToLower, "wndpaneleldadexdata") = 0 Then
                 'data panel
                 wpnl_List.AddPanel(cntrl)
             End If
