@@ -243,7 +243,7 @@ Public Class AltBitmap : Inherits Attribute
     Public Sub New(ByVal Value As Integer, ByVal ImgFile As String, ByVal ImgX As Int64, ByVal ImgY As Int64)
         mVal = Value
         mImgFile = ImgFile
-        Dim impPath As String = Application.StartupPath & "\images\" & ImgFile & ".jpg"
+        Dim impPath As String = IO.Path.Combine(Application.StartupPath, "images", ImgFile & ".jpg")
         If IO.File.Exists(impPath) Then
             mImg = Image.FromFile(impPath)
         Else

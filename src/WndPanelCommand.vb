@@ -258,7 +258,7 @@ Partial Public Class WndPanelCommand
         Dim ret As String = ""
 
         Select Case Params(0)
-            Case "" : ret = "ERROR - no ATC prefix"
+            Case "" : Return "ERROR - no ATC prefix"
         End Select
 
         Dim net As VatsimIvaoInfo.SimNetwork = Me.GetNet(Params(1))
@@ -278,7 +278,7 @@ Partial Public Class WndPanelCommand
     Private Function Command_ATIS(ByVal Params() As String) As String
         Dim ret As String = ""
         Select Case Params(0)
-            Case "" : ret = "ERROR - no callsign"
+            Case "" : Return "ERROR - no callsign"
         End Select
 
         Dim net As VatsimIvaoInfo.SimNetwork = Me.GetNet(Params(1))
@@ -325,10 +325,10 @@ Partial Public Class WndPanelCommand
     Private Function Command_METAR(ByVal Params() As String) As String
         Dim ret As String = ""
         Select Case Params(0)
-            Case "" : ret = "ERROR - no airport code "
+            Case "" : Return "ERROR - no airport code "
         End Select
 
-        If (Params(0).Length <> 4) Then ret = "ERROR - wrong airportcode"
+        If (Params(0).Length <> 4) Then Return "ERROR - wrong airportcode"
 
         Dim metar As String
 
@@ -433,7 +433,7 @@ Partial Public Class WndPanelCommand
         Dim Callsign As String
 
         Select Case Params(0)
-            Case "" : ret = "ERROR - no callsign"
+            Case "" : Return "ERROR - no callsign"
         End Select
         Callsign = Params(0)
 

@@ -1,0 +1,84 @@
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Starts the program's main form against a simulator memory file and drives its controls as a
+''' user would.
+''' </summary>
+Module Helpers
+    Public Memory As String
+
+    ''' <summary>
+    ''' A fresh 64 KiB memory file for the simulator stand-in, with a flap step that Read accepts.
+    ''' </summary>
+    Public Sub NewMemory()
+        Memory = Path.GetTempFileName()
+        File.WriteAllBytes(Memory, New Byte(65535) {})
+        Environment.SetEnvironmentVariable("FSUIPC_MEMORY", Memory)
+        Poke(&H3BFA, 0, 8)
+    End Sub
+
+    Public Sub Poke(ByVal Offset As Integer, ParamArray Bytes() As Byte)
+        Using f As New FileStream(Memory, FileMode.Open, FileAccess.Write, FileShare.ReadWrite)
+            f.Position = Offset
+            f.Write(Bytes, 0, Bytes.Length)
+        End Using
+    End Sub
+
+    Public Function Peek(ByVal Offset As Integer, ByVal Count As Integer) As Byte()
+        Dim b(Count - 1) As Byte
+        Using f As New FileStream(Memory, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            f.Position = Offset
+            f.Read(b, 0, Count)
+        End Using
+        Return b
+    End Function
+
+    Public Function StartForm() As Form1
+        If Memory Is Nothing Then NewMemory()
+        Dim f As New Form1
+        f.Show()
+        Pump(300)
+        Return f
+    End Function
+
+    Public Sub Pump(ByVal Milliseconds As Integer)
+        Dim Until As DateTime = Now.AddMilliseconds(Milliseconds)
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop While Now < Until
+    End Sub
+
+    ''' <summary>
+    ''' Calls a control's protected On... method, which raises the event its handlers hear.
+    ''' </summary>
+    Public Sub Raise(ByVal Target As Object, ByVal Method As String, ByVal Args As EventArgs)
+        Target.GetType().GetMethod(Method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Type() {Args.GetType()}, Nothing).Invoke(Target, New Object() {Args})
+    End Sub
+
+    ''' <summary>
+    ''' Presses and releases a mouse button at X, Y on a control, then clicks it.
+    ''' </summary>
+    Public Sub Click(ByVal Target As Control, ByVal X As Integer, ByVal Y As Integer, Optional ByVal Button As MouseButtons = MouseButtons.Left)
+        Raise(Target, "OnMouseDown", New MouseEventArgs(Button, 1, X, Y, 0))
+        Raise(Target, "OnClick", New MouseEventArgs(Button, 1, X, Y, 0))
+    End Sub
+
+    ''' <summary>
+    ''' Types a command into the console and returns what it prints.
+    ''' </summary>
+    Public Function Console(ByVal f As Form1, ByVal Command As String) As String
+        f.WndPanelCommand1.tb_Cmd.Text = Command
+        f.WndPanelCommand1.bttn_Cmd.PerformClick()
+        Return f.WndPanelCommand1.lbl_Out.Text
+    End Function
+
+    Public Function DataValue(ByVal Panel As WndPanelELDADEXData, ByVal Field As String) As String
+        For Each it As ListViewItem In Panel.lv_Data.Items
+            If it.Text = Field Then Return it.SubItems(1).Text
+        Next
+        Return Nothing
+    End Function
+End Module
