@@ -139,7 +139,7 @@ Public Class VatsimIvaoInfo
     End Function
 
     Public Function GetUserInfo(ByVal Callsign As String) As UserData
-        Dim Info As Object = New UserData
+        Dim Info As ValueType = New UserData
         For Each User As String() In Users
             If Field(User, "callsign").ToUpper = Callsign.ToUpper Then
                 For Each fi As Reflection.FieldInfo In GetType(UserData).GetFields

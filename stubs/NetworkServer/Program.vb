@@ -25,7 +25,10 @@ Module Program
 
     Private Sub Answer(ByVal Stream As NetworkStream, ByVal Folder As String)
         Dim Reader As New StreamReader(Stream)
-        Dim RequestLine() As String = Reader.ReadLine().Split(" "c)
+        Dim Line As String = Reader.ReadLine()
+        ' A connection that sends nothing gets no answer.
+        If Line Is Nothing Then Exit Sub
+        Dim RequestLine() As String = Line.Split(" "c)
         ' The headers end with an empty line.
         Do While Reader.ReadLine() <> ""
         Loop
