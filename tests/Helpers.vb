@@ -37,6 +37,9 @@ Module Helpers
 
     Public Function StartForm() As Form1
         If Memory Is Nothing Then NewMemory()
+        ' Frees the images that earlier forms drew.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         Dim f As New Form1
         f.Show()
         Pump(300)

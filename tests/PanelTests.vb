@@ -16,6 +16,8 @@ Public Class PanelTests
     <Fact>
     Public Sub PanelsCollapseCloseMoveResizeAndComeBackAtTheNextStart()
         Dim Left, Top, Width As Integer
+        ' Starts from the designer's layout, whatever earlier tests kept.
+        Application.UserAppDataRegistry.DeleteSubKeyTree("Panels", False)
         Using f As Form1 = StartForm()
             Dim P As WndPanel = f.wpnl_MIP_Panel
             Dim Height As Integer = P.Height

@@ -1,0 +1,129 @@
+Imports System.Reflection
+
+Public Class ConsoleMapAboutTests
+    <Fact>
+    Public Sub ConsoleAnswersAndRemembersCommands()
+        Using f As Form1 = StartForm()
+            Dim Help As String = Console(f, "HELP")
+            Assert.StartsWith("METAR [ICAOCode]", Help)
+            Assert.Equal(10, Help.Split(New String() {vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Length)
+            Assert.Equal("ELDADEX Monitor" & vbCrLf & " build " & Application.ProductVersion, Console(f, "STATUS"))
+            Assert.Equal("NETwork set to IVAO", Console(f, "SET NET IVAO"))
+            Assert.Equal("Wrong parameters for SET command", Console(f, "SET NET X"))
+            Assert.Equal("RaNGe set to 1 nm", Console(f, "SET RNG 0"))
+            Assert.Equal("ERROR - Unknown command ""FLY"". Use HELP to list all commands", Console(f, "fly now"))
+            Dim Cmd As WndPanelCommand = f.WndPanelCommand1
+            Cmd.tb_Cmd.Text = "ATC EDDF"
+            Cmd.bttn_Store.PerformClick()
+            Cmd.bttn_Mem_C.PerformClick()
+            Cmd.tb_Cmd.Text = ""
+            Cmd.bttn_Mem_C.PerformClick()
+            Assert.Equal("ATC EDDF", Cmd.tb_Cmd.Text)
+        End Using
+        Using f As Form1 = StartForm()
+            f.WndPanelCommand1.bttn_Mem_C.PerformClick()
+            Assert.Equal("ATC EDDF", f.WndPanelCommand1.tb_Cmd.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MetarDecoderDecodesAReportInTheChosenLanguage()
+        Dim Report As String = "METAR EDDF 151250Z 25010G25KT 4000 -RA BKN012 OVC030 08/06 Q1009 TEMPO 2000 "
+        MetarDecoder.Language = "EN"
+        Dim Text As String = New MetarDecoder(Report).DecodedMetar.ToString
+        Assert.Contains("Wind: 10KT to 25KT 250DEG" & vbCrLf & "Visibility: 4000m; " & vbCrLf & "Weather: Light Rain; Clouds: broken 1200ft; overcast 3000ft; " & vbCrLf & _
+                        "QNH=1009hPa Temp: 8C Dew point: 6C", Text)
+        Assert.Contains("Trend: temporary " & vbCrLf & "Visibility: 2000m; ", Text)
+        Dim Folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(Folder)
+        Dim Before As String = Environment.CurrentDirectory
+        File.WriteAllLines(Path.Combine(Folder, "LangDE.txt"), New String() {"Wind~Wind aus"})
+        Environment.CurrentDirectory = Folder
+        Try
+            MetarDecoder.Language = "DE"
+            Assert.Contains("Wind aus: 10KT to 25KT 250DEG", New MetarDecoder(Report).DecodedMetar.ToString)
+        Finally
+            Environment.CurrentDirectory = Before
+            MetarDecoder.Language = "EN"
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MapDrawsTheSiteInfoAndFollowsItsControls()
+        Dim Folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(Folder)
+        ' A ground polygon of 40 points around 30 degrees from 0, 0, then the closing marker.
+        Using w As New BinaryWriter(File.Create(Path.Combine(Folder, "worldmap.dat")))
+            w.Write(-1) : w.Write(1)
+            For i As Integer = 0 To 39
+                w.Write(CInt(30000000 * Math.Cos(i * Math.PI / 20))) : w.Write(CInt(30000000 * Math.Sin(i * Math.PI / 20)))
+            Next
+            w.Write(-1) : w.Write(0)
+        End Using
+        File.WriteAllLines(Path.Combine(Folder, "fir.dat"), New String() {"TEST,4,-5,-5,5,5,0,0,0", "-5,-5", "-5,5", "5,5", "5,-5"})
+        Dim Settings As New AppSettings
+        Settings.SiteInfo_Directory = Folder
+        Settings.StoreSettings()
+        Using f As Form1 = StartForm()
+            Dim Map As WndPanelMap = f.WndPanelMap1
+            Map.ShowMe()
+            Map.SetBounds(0, 0, 300, 240)
+            Pump(300)
+            Map.pnl.Refresh()
+            Pump(300)
+            Dim Shot As New Bitmap(Map.pnl.Width, Map.pnl.Height)
+            Using g As Graphics = Graphics.FromImage(Shot)
+                g.CopyFromScreen(Map.pnl.PointToScreen(Point.Empty), Point.Empty, Shot.Size)
+            End Using
+            ' Ground 10 px from the centre, water 40 px from it, the region's outline 5 px from it.
+            Assert.Equal(Color.LightGray.ToArgb, Shot.GetPixel(Shot.Width \ 2 + 10, Shot.Height \ 2 + 10).ToArgb)
+            Assert.Equal(Color.LightBlue.ToArgb, Shot.GetPixel(Shot.Width \ 2 + 40, Shot.Height \ 2 + 40).ToArgb)
+            Assert.Equal(Color.DarkGray.ToArgb, Shot.GetPixel(Shot.Width \ 2 + 5, Shot.Height \ 2).ToArgb)
+            Dim X As Integer = Map.pnl.Width \ 2 + 10
+            Dim Y As Integer = Map.pnl.Height \ 2 - 10
+            Raise(Map.pnl, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, X, Y, 0))
+            Assert.Equal("LAT: " & CSng(-60 * (Y - Map.pnl.Height / 2)) / 60 & ", LON: " & CSng(60 * (X - Map.pnl.Width / 2)) / 60 & " Center: 0, 0", Map.lbl_out.Text)
+            Map.ud_Scale.Value = 3000
+            Raise(Map.pnl, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, X, Y, 0))
+            Assert.Equal("LAT: " & CSng(-30 * (Y - Map.pnl.Height / 2)) / 60 & ", LON: " & CSng(30 * (X - Map.pnl.Width / 2)) / 60 & " Center: 0, 0", Map.lbl_out.Text)
+            Map.bttn_move_up.PerformClick()
+            Assert.Equal("Center: " & Map.pnl.Height / 10 * 30 / 60 & ", 0", Map.lbl_out.Text)
+            Map.bttn_move_center.PerformClick()
+            Assert.Equal("Center: 0, 0", Map.lbl_out.Text)
+            Map.ud_Density.Value = 50
+            Map.pnl.Refresh()
+            Pump(300)
+            Using g As Graphics = Graphics.FromImage(Shot)
+                g.CopyFromScreen(Map.pnl.PointToScreen(Point.Empty), Point.Empty, Shot.Size)
+            End Using
+            ' With 40 points the ground polygon is now too small to draw.
+            Assert.Equal(Color.LightBlue.ToArgb, Shot.GetPixel(Shot.Width \ 2 + 20, Shot.Height \ 2 + 20).ToArgb)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsTitleBuildCopyrightAndDescription()
+        Dim Texts As String = Nothing
+        Dim Closer As New Timer With {.Interval = 100}
+        AddHandler Closer.Tick, Sub()
+                                    For Each About As Form In Application.OpenForms
+                                        If TypeOf About Is AboutForm Then
+                                            With CType(About, AboutForm)
+                                                Texts = .lbl_App.Text & "|" & .lbl_Copyright.Text & "|" & .lbl_About.Text
+                                            End With
+                                            About.Close()
+                                            Exit For
+                                        End If
+                                    Next
+                                End Sub
+        Using f As Form1 = StartForm()
+            Closer.Start()
+            f.bttn_About.PerformClick()
+            Closer.Stop()
+            Dim A As Assembly = GetType(Form1).Assembly
+            Assert.Equal("ELDADEX Monitor" & vbCrLf & " build " & Application.ProductVersion & "|" & _
+                         CType(Attribute.GetCustomAttribute(A, GetType(AssemblyCopyrightAttribute)), AssemblyCopyrightAttribute).Copyright & "|" & _
+                         CType(Attribute.GetCustomAttribute(A, GetType(AssemblyDescriptionAttribute)), AssemblyDescriptionAttribute).Description, Texts)
+        End Using
+    End Sub
+End Class
