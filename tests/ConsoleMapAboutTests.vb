@@ -104,20 +104,9 @@ Public Class ConsoleMapAboutTests
     <Fact>
     Public Sub AboutShowsTitleBuildCopyrightAndDescription()
         Dim Texts As String = Nothing
-        Dim Closer As New Timer With {.Interval = 100}
-        AddHandler Closer.Tick, Sub()
-                                    For Each About As Form In Application.OpenForms
-                                        If TypeOf About Is AboutForm Then
-                                            With CType(About, AboutForm)
-                                                Texts = .lbl_App.Text & "|" & .lbl_Copyright.Text & "|" & .lbl_About.Text
-                                            End With
-                                            About.Close()
-                                            Exit For
-                                        End If
-                                    Next
-                                End Sub
         Using f As Form1 = StartForm()
-            Closer.Start()
+            Dim Closer As Timer = DialogCloser(Function(About) TypeOf About Is AboutForm, _
+                Sub(About) Texts = CType(About, AboutForm).lbl_App.Text & "|" & CType(About, AboutForm).lbl_Copyright.Text & "|" & CType(About, AboutForm).lbl_About.Text)
             f.bttn_About.PerformClick()
             Closer.Stop()
             Dim A As Assembly = GetType(Form1).Assembly

@@ -57,13 +57,7 @@ Public Class GoFlightTests
     <Fact>
     Public Sub MissingDeviceShowsTheErrorAndTheProgramOpens()
         Dim Shown As String = Nothing
-        Dim Closer As New Timer With {.Interval = 100}
-        AddHandler Closer.Tick, Sub()
-                                    For Each Box As Form In Application.OpenForms
-                                        If Box.Text = "COM connection error" Then Shown = Box.Text : Box.Close() : Exit For
-                                    Next
-                                End Sub
-        Closer.Start()
+        Dim Closer As Timer = DialogCloser(Function(Box) Box.Text = "COM connection error", Sub(Box) Shown = Box.Text)
         Using f As Form1 = StartForm()
             Closer.Stop()
             Assert.Equal("COM connection error", Shown)

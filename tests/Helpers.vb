@@ -35,8 +35,13 @@ Module Helpers
         Return b
     End Function
 
-    Public Function StartForm() As Form1
+    ''' <summary>
+    ''' Starts the main form from the designer's layout, or with KeepLayout from the panel states
+    ''' the last start kept. Mono scales the kept bounds again at each start, so they grow.
+    ''' </summary>
+    Public Function StartForm(Optional ByVal KeepLayout As Boolean = False) As Form1
         If Memory Is Nothing Then NewMemory()
+        If Not KeepLayout Then Application.UserAppDataRegistry.DeleteSubKeyTree("Panels", False)
         ' Frees the images that earlier forms drew.
         GC.Collect()
         GC.WaitForPendingFinalizers()
@@ -76,6 +81,20 @@ Module Helpers
         f.WndPanelCommand1.tb_Cmd.Text = Command
         f.WndPanelCommand1.bttn_Cmd.PerformClick()
         Return f.WndPanelCommand1.lbl_Out.Text
+    End Function
+
+    ''' <summary>
+    ''' A timer that hands each modal dialog the test waits for to Read, then closes it.
+    ''' </summary>
+    Public Function DialogCloser(ByVal Wanted As Func(Of Form, Boolean), ByVal Read As Action(Of Form)) As Timer
+        Dim Closer As New Timer With {.Interval = 100}
+        AddHandler Closer.Tick, Sub()
+                                    For Each Dialog As Form In Application.OpenForms
+                                        If Wanted(Dialog) Then Read(Dialog) : Dialog.Close() : Exit For
+                                    Next
+                                End Sub
+        Closer.Start()
+        Return Closer
     End Function
 
     Public Function DataValue(ByVal Panel As WndPanelELDADEXData, ByVal Field As String) As String

@@ -16,8 +16,6 @@ Public Class PanelTests
     <Fact>
     Public Sub PanelsCollapseCloseMoveResizeAndComeBackAtTheNextStart()
         Dim Left, Top, Width As Integer
-        ' Starts from the designer's layout, whatever earlier tests kept.
-        Application.UserAppDataRegistry.DeleteSubKeyTree("Panels", False)
         Using f As Form1 = StartForm()
             Dim P As WndPanel = f.wpnl_MIP_Panel
             Dim Height As Integer = P.Height
@@ -44,7 +42,7 @@ Public Class PanelTests
             Raise(f.wpnl_EFIS_Panel.lbl_c_Close, "OnClick", EventArgs.Empty)
             Assert.False(f.wpnl_EFIS_Panel.Visible)
         End Using
-        Using f As Form1 = StartForm()
+        Using f As Form1 = StartForm(True)
             Try
                 ' Mono scales the whole form, the restored bounds with it, by the font's factor.
                 Dim Factor As Double = f.ClientSize.Width / 872
