@@ -24,6 +24,8 @@ Public Class SettingsTests
                 Assert.Equal(Color.Navy, f.WndPanelCommand1.lbl_Out.BackColor)
                 Edit(f, "Track_Refresh_Rate", 10)
                 Assert.Equal(10000, f.TimerTrack.Interval)
+                Edit(f, "Track_Buffer_Size", 3000)
+                Assert.Equal(3001, f.WndPanelMap1.ELDADEX.TrackBuffer.Length)
                 Dim Err As Exception = Assert.ThrowsAny(Of Exception)(Sub() Edit(f, "Track_Refresh_Rate", 4))
                 Assert.Equal("Refresh rate has to be between 5 and 300 seconds", Err.GetBaseException.Message)
                 Err = Assert.ThrowsAny(Of Exception)(Sub() Edit(f, "SiteInfo_Directory", "/no/such/folder"))
@@ -34,6 +36,7 @@ Public Class SettingsTests
                 RemoveHandler AppSettings.SettingChanged, Count
                 Edit(f, "Console_BackColor", Color.Black)
                 Edit(f, "Track_Refresh_Rate", 60)
+                Edit(f, "Track_Buffer_Size", 5000)
             End Try
         End Using
     End Sub

@@ -136,6 +136,20 @@ Public Class SimulatorLinkTests
                 Assert.Equal(1, PM.TrackBufferPos)
                 Assert.Equal(480, PM.TrackBuffer(0).X, 1)
                 Assert.Equal(3000, PM.TrackBuffer(0).Y, 1)
+                ' A second position a degree south, and the map draws the track between them.
+                Poke(&H560, BitConverter.GetBytes(CLng(49 / 90 * 10001750.0# * 65536.0# * 65536.0#)))
+                Pump(1500)
+                Raise(f.TimerTrack, "OnTick", EventArgs.Empty)
+                Assert.Equal(2, PM.TrackBufferPos)
+                f.WndPanelMap1.ShowMe()
+                f.WndPanelMap1.SetBounds(0, 0, 300, 240)
+                f.WndPanelMap1.bttn_move_center.PerformClick()
+                Pump(300)
+                Dim Shot As New Bitmap(f.WndPanelMap1.pnl.Width, f.WndPanelMap1.pnl.Height)
+                Using g As Graphics = Graphics.FromImage(Shot)
+                    g.CopyFromScreen(f.WndPanelMap1.pnl.PointToScreen(Point.Empty), Point.Empty, Shot.Size)
+                End Using
+                Assert.Equal(Color.Crimson.ToArgb, Shot.GetPixel(Shot.Width \ 2, Shot.Height \ 2).ToArgb)
             Finally
                 Settings.Tracking_Enabled = False
                 Settings.StoreSettings()
