@@ -41,14 +41,12 @@ Public Class VatsimIvaoInfo
         "planned_depairport_lat:planned_depairport_lon:planned_destairport_lat:planned_destairport_lon:atis_message:" & _
         "time_last_atis_received:time_connected:client_software_name:client_software_version").Split(":"c)
 
-    Private mNetwork As SimNetwork
     Private mStatusURL As String
     Private mDataURL As String = ""
     Private mMetarURL As String = ""
     Private Users As New List(Of String())
 
     Public Sub New(ByVal Network As SimNetwork, ByVal StatusURL As String)
-        mNetwork = Network
         mStatusURL = StatusURL
     End Sub
 
