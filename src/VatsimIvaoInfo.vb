@@ -90,11 +90,20 @@ Public Class VatsimIvaoInfo
         Return Lst.ToArray
     End Function
 
-    Public Function LoadAtis(ByVal Callsign As String) As String
+    ''' <summary>
+    ''' The client with this callsign, ignoring case; Nothing when there is none.
+    ''' </summary>
+    Private Function FindUser(ByVal Callsign As String) As String()
         For Each User As String() In Users
-            If Field(User, "callsign").ToUpper = Callsign.ToUpper Then Return Field(User, "atis_message").Replace("^§", vbCrLf)
+            If Field(User, "callsign").ToUpper = Callsign.ToUpper Then Return User
         Next
-        Return ""
+        Return Nothing
+    End Function
+
+    Public Function LoadAtis(ByVal Callsign As String) As String
+        Dim User() As String = FindUser(Callsign)
+        If User Is Nothing Then Return ""
+        Return Field(User, "atis_message").Replace("^§", vbCrLf)
     End Function
 
     Public Function LoadMetar(ByVal ICAO As String) As String
@@ -130,22 +139,19 @@ Public Class VatsimIvaoInfo
     End Function
 
     Public Function GetATCFreq(ByVal Callsign As String) As String
-        For Each User As String() In Users
-            If Field(User, "clienttype") = "ATC" And Field(User, "callsign").ToUpper = Callsign.ToUpper Then Return Field(User, "frequency")
-        Next
-        Return ""
+        Dim User() As String = FindUser(Callsign)
+        If User Is Nothing OrElse Field(User, "clienttype") <> "ATC" Then Return ""
+        Return Field(User, "frequency")
     End Function
 
     Public Function GetUserInfo(ByVal Callsign As String) As UserData
         Dim Info As ValueType = New UserData
-        For Each User As String() In Users
-            If Field(User, "callsign").ToUpper = Callsign.ToUpper Then
-                For Each fi As Reflection.FieldInfo In GetType(UserData).GetFields
-                    fi.SetValue(Info, Field(User, fi.Name))
-                Next
-                Exit For
-            End If
-        Next
+        Dim User() As String = FindUser(Callsign)
+        If User IsNot Nothing Then
+            For Each fi As Reflection.FieldInfo In GetType(UserData).GetFields
+                fi.SetValue(Info, Field(User, fi.Name))
+            Next
+        End If
         Return Info
     End Function
 End Class

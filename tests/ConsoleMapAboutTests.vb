@@ -71,10 +71,7 @@ Public Class ConsoleMapAboutTests
             Pump(300)
             Map.pnl.Refresh()
             Pump(300)
-            Dim Shot As New Bitmap(Map.pnl.Width, Map.pnl.Height)
-            Using g As Graphics = Graphics.FromImage(Shot)
-                g.CopyFromScreen(Map.pnl.PointToScreen(Point.Empty), Point.Empty, Shot.Size)
-            End Using
+            Dim Shot As Bitmap = Screenshot(Map.pnl)
             ' Ground 10 px from the centre, water 40 px from it, the region's outline 5 px from it.
             Assert.Equal(Color.LightGray.ToArgb, Shot.GetPixel(Shot.Width \ 2 + 10, Shot.Height \ 2 + 10).ToArgb)
             Assert.Equal(Color.LightBlue.ToArgb, Shot.GetPixel(Shot.Width \ 2 + 40, Shot.Height \ 2 + 40).ToArgb)
@@ -93,9 +90,7 @@ Public Class ConsoleMapAboutTests
             Map.ud_Density.Value = 50
             Map.pnl.Refresh()
             Pump(300)
-            Using g As Graphics = Graphics.FromImage(Shot)
-                g.CopyFromScreen(Map.pnl.PointToScreen(Point.Empty), Point.Empty, Shot.Size)
-            End Using
+            Shot = Screenshot(Map.pnl)
             ' With 40 points the ground polygon is now too small to draw.
             Assert.Equal(Color.LightBlue.ToArgb, Shot.GetPixel(Shot.Width \ 2 + 20, Shot.Height \ 2 + 20).ToArgb)
         End Using

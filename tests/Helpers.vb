@@ -26,6 +26,14 @@ Module Helpers
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The aircraft position in the simulator's units.
+    ''' </summary>
+    Public Sub PokePosition(ByVal Lat As Double, ByVal Lon As Double)
+        Poke(&H560, BitConverter.GetBytes(CLng(Lat / 90 * 10001750.0# * 65536.0# * 65536.0#)))
+        Poke(&H568, BitConverter.GetBytes(CLng(Lon / 360 * 65536.0# * 65536.0# * 65536.0# * 65536.0#)))
+    End Sub
+
     Public Function Peek(ByVal Offset As Integer, ByVal Count As Integer) As Byte()
         Dim b(Count - 1) As Byte
         Using f As New FileStream(Memory, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
@@ -49,6 +57,26 @@ Module Helpers
         f.Show()
         Pump(300)
         Return f
+    End Function
+
+    ''' <summary>
+    ''' Starts reading, lets the read timer tick once and stops it again.
+    ''' </summary>
+    Public Sub ReadOnce(ByVal f As Form1)
+        f.bttn_Start.PerformClick()
+        Pump(1500)
+        f.bttn_Stop.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' What the screen shows of a control.
+    ''' </summary>
+    Public Function Screenshot(ByVal Target As Control) As Bitmap
+        Dim Shot As New Bitmap(Target.Width, Target.Height)
+        Using g As Graphics = Graphics.FromImage(Shot)
+            g.CopyFromScreen(Target.PointToScreen(Point.Empty), Point.Empty, Shot.Size)
+        End Using
+        Return Shot
     End Function
 
     Public Sub Pump(ByVal Milliseconds As Integer)

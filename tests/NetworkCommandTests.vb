@@ -115,12 +115,9 @@ Public Class NetworkCommandTests
     <Fact>
     Public Sub RangeAroundTheAircraftAndTheOtherNetwork()
         ' The aircraft at 50 N 8 E: the tower is 22 nm away, the pilot 38 nm.
-        Poke(&H560, BitConverter.GetBytes(CLng(50 / 90 * 10001750.0# * 65536.0# * 65536.0#)))
-        Poke(&H568, BitConverter.GetBytes(CLng(8 / 360 * 65536.0# * 65536.0# * 65536.0# * 65536.0#)))
+        PokePosition(50, 8)
         Using f As Form1 = StartOnNetwork()
-            f.bttn_Start.PerformClick()
-            Pump(1500)
-            f.bttn_Stop.PerformClick()
+            ReadOnce(f)
             Assert.Equal("RaNGe set to 30 nm", Console(f, "SET RNG 30"))
             Assert.Equal("EDDF_TWR 22.1 nm", Console(f, "RNG A"))
             Assert.Equal("No ATC and/or Pilots found in range of 30 nm", Console(f, "RNG P"))

@@ -83,9 +83,7 @@ Public Class SimulatorLinkTests
     <Fact>
     Public Sub FrequencyAndSwitchClicksWriteTheirOffsets()
         Using f As Form1 = StartForm()
-            f.bttn_Start.PerformClick()
-            Pump(1500)
-            f.bttn_Stop.PerformClick()
+            ReadOnce(f)
             ' Plus half of COM1 SBY FREQ: 118.000 + 25 kHz is written as 118.02.
             Click(f.wpnl_RADIO_Panel.pic, 123, 38)
             Assert.Equal(New Byte() {&H2, &H18}, Peek(&H311A, 2))
@@ -93,9 +91,7 @@ Public Class SimulatorLinkTests
             Assert.Contains("FSUIPC Command Sent: 0x311A - 1802 (COM1 SBY FREQ)", f.sbar.Panels(2).Text)
             ' Minus half steps back down.
             Poke(&H311A, &H2, &H18)
-            f.bttn_Start.PerformClick()
-            Pump(1500)
-            f.bttn_Stop.PerformClick()
+            ReadOnce(f)
             Click(f.wpnl_RADIO_Panel.pic, 100, 38)
             Assert.Equal(New Byte() {&H0, &H18}, Peek(&H311A, 2))
             Click(f.wpnl_RADIO_Panel.pic, 70, 86)
@@ -120,9 +116,7 @@ Public Class SimulatorLinkTests
 
     <Fact>
     Public Sub TrackingAddsThePositionsForTheMap()
-        ' Latitude 50 and longitude 8 in the simulator's units.
-        Poke(&H560, BitConverter.GetBytes(CLng(50 / 90 * 10001750.0# * 65536.0# * 65536.0#)))
-        Poke(&H568, BitConverter.GetBytes(CLng(8 / 360 * 65536.0# * 65536.0# * 65536.0# * 65536.0#)))
+        PokePosition(50, 8)
         Dim Settings As New AppSettings
         Using f As Form1 = StartForm()
             Try
@@ -137,7 +131,7 @@ Public Class SimulatorLinkTests
                 Assert.Equal(480, PM.TrackBuffer(0).X, 1)
                 Assert.Equal(3000, PM.TrackBuffer(0).Y, 1)
                 ' A second position a degree south, and the map draws the track between them.
-                Poke(&H560, BitConverter.GetBytes(CLng(49 / 90 * 10001750.0# * 65536.0# * 65536.0#)))
+                PokePosition(49, 8)
                 Pump(1500)
                 Raise(f.TimerTrack, "OnTick", EventArgs.Empty)
                 Assert.Equal(2, PM.TrackBufferPos)
@@ -145,10 +139,7 @@ Public Class SimulatorLinkTests
                 f.WndPanelMap1.SetBounds(0, 0, 300, 240)
                 f.WndPanelMap1.bttn_move_center.PerformClick()
                 Pump(300)
-                Dim Shot As New Bitmap(f.WndPanelMap1.pnl.Width, f.WndPanelMap1.pnl.Height)
-                Using g As Graphics = Graphics.FromImage(Shot)
-                    g.CopyFromScreen(f.WndPanelMap1.pnl.PointToScreen(Point.Empty), Point.Empty, Shot.Size)
-                End Using
+                Dim Shot As Bitmap = Screenshot(f.WndPanelMap1.pnl)
                 Assert.Equal(Color.Crimson.ToArgb, Shot.GetPixel(Shot.Width \ 2, Shot.Height \ 2).ToArgb)
             Finally
                 Settings.Tracking_Enabled = False
