@@ -288,8 +288,19 @@ Partial Public Class WndPanelCommand
         Return ret
     End Function
 
+    ''' <summary>
+    ''' The 737's flap detents, as in ELDADEX_Data's FlapPositions, with the 737-800's placard
+    ''' limit speeds.
+    ''' </summary>
     Private Function Command_FLAPS(ByVal Params() As String) As String
-        Return ""
+        Dim Detents() As Integer = {1, 2, 5, 10, 15, 25, 30, 40}
+        Dim Speeds() As Integer = {250, 250, 250, 210, 200, 190, 175, 162}
+        Dim lst(Detents.Length - 1) As String
+        Dim i As Integer
+        For i = 0 To Detents.Length - 1
+            lst(i) = "Flaps " & Detents(i) & " - " & Speeds(i) & " kt"
+        Next i
+        Return String.Join(vbCrLf, lst)
     End Function
 
     ''' <summary>

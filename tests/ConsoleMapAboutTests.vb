@@ -11,6 +11,11 @@ Public Class ConsoleMapAboutTests
             Assert.Equal("NETwork set to IVAO", Console(f, "SET NET IVAO"))
             Assert.Equal("Wrong parameters for SET command", Console(f, "SET NET X"))
             Assert.Equal("RaNGe set to 1 nm", Console(f, "SET RNG 0"))
+            Dim Flaps() As String = Console(f, "FLAPS").Split(New String() {vbCrLf}, StringSplitOptions.None)
+            Assert.Equal(8, Flaps.Length)
+            Assert.Equal("Flaps 1 - 250 kt", Flaps(0))
+            Assert.Equal("Flaps 10 - 210 kt", Flaps(3))
+            Assert.Equal("Flaps 40 - 162 kt", Flaps(7))
             Assert.Equal("ERROR - Unknown command ""FLY"". Use HELP to list all commands", Console(f, "fly now"))
             Dim Cmd As WndPanelCommand = f.WndPanelCommand1
             Cmd.tb_Cmd.Text = "ATC EDDF"
