@@ -106,9 +106,14 @@ Public Class VatsimIvaoInfo
         Return Field(User, "atis_message").Replace("^§", vbCrLf)
     End Function
 
+    ''' <summary>
+    ''' The service's report with the "METAR " head that MetarDecoder needs; "" when there is none.
+    ''' </summary>
     Public Function LoadMetar(ByVal ICAO As String) As String
         If mMetarURL = "" Then Return ""
-        Return Web.OpenURL(mMetarURL & "?id=" & ICAO, 0).Trim
+        Dim Report As String = Web.OpenURL(mMetarURL & "?id=" & ICAO, 0).Trim
+        If Report = "" Then Return ""
+        Return "METAR " & Report
     End Function
 
     ''' <summary>

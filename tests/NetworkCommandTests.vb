@@ -87,10 +87,11 @@ Public Class NetworkCommandTests
     <Fact>
     Public Sub MetarFromTheNetworkTheWeatherPageAndDecoded()
         Using f As Form1 = StartOnNetwork()
-            Assert.Equal("EDDF 151250Z 25010KT 9999 FEW030 12/08 Q1013 NOSIG", Console(f, "METAR EDDF I"))
+            Assert.Equal("METAR EDDF 151250Z 25010KT 9999 FEW030 12/08 Q1013 NOSIG", Console(f, "METAR EDDF I"))
+            Assert.Equal("", Console(f, "METAR LFPG I"))
             Assert.Equal("METAR EDDF 151220Z 24008KT CAVOK 11/07 Q1014", Console(f, "METAR EDDF R"))
-            Dim Decoded As String = Console(f, "METAR EDDF R D EN")
-            Assert.StartsWith("METAR EDDF 151220Z 24008KT CAVOK 11/07 Q1014" & vbCrLf & vbCrLf, Decoded)
+            Dim Decoded As String = Console(f, "METAR EDDF I D EN")
+            Assert.StartsWith("METAR EDDF 151250Z 25010KT 9999 FEW030 12/08 Q1013 NOSIG" & vbCrLf & vbCrLf, Decoded)
             Assert.Contains("METAR for airport: EDDF" & vbCrLf & "Issued on: 15.", Decoded)
         End Using
     End Sub
