@@ -559,6 +559,7 @@ Public Class AppSettings
 					End Select
 				End If
 			Next
+			rkey.Close()
 
 			' Raised only when the save actually ran.
 			RaiseEvent SettingChanged()
@@ -597,7 +598,7 @@ Public Class AppSettings
 						'Load boolean value
 						Dim fontConv As New System.ComponentModel.BooleanConverter
 						objValue = rkey.GetValue(pi.Name, Nothing)
-						pi.SetValue(Me, CBool(fontConv.ConvertFromString(objValue)), Nothing)
+						If Not objValue Is Nothing Then pi.SetValue(Me, CBool(fontConv.ConvertFromString(objValue)), Nothing)
 					Case "COLOR"
 						'Load color value
 						Dim fontConv As New System.Drawing.ColorConverter
@@ -643,6 +644,7 @@ Public Class AppSettings
 				End Select
 			Next
 
+			rkey.Close()
 			' Restored before the event, so a handler that calls StoreSettings is not ignored.
 			DoSave = True
 

@@ -237,15 +237,17 @@ Public Class AltBitmap : Inherits Attribute
 
     ''' <summary>
     ''' The image is read from images\&lt;ImgFile&gt;.jpg under the startup folder at construction.
-    ''' Reflection builds a new attribute instance on each GetCustomAttributes call, so every lookup
-    ''' reads the file again. A missing file leaves the image Nothing, and Draw then paints nothing.
+    ''' Reflection builds a new attribute instance on each GetCustomAttributes call, so each file is
+    ''' read once and its image shared by every later instance. A missing file leaves the image
+    ''' Nothing, and Draw then paints nothing.
     ''' </summary>
     Public Sub New(ByVal Value As Integer, ByVal ImgFile As String, ByVal ImgX As Int64, ByVal ImgY As Int64)
         mVal = Value
         mImgFile = ImgFile
         Dim impPath As String = IO.Path.Combine(Application.StartupPath, "images", ImgFile & ".jpg")
-        If IO.File.Exists(impPath) Then
-            mImg = Image.FromFile(impPath)
+        If Not Images.ContainsKey(impPath) AndAlso IO.File.Exists(impPath) Then Images(impPath) = Image.FromFile(impPath)
+        If Images.ContainsKey(impPath) Then
+            mImg = Images(impPath)
         Else
             mImg = Nothing
         End If
@@ -273,6 +275,7 @@ Public Class AltBitmap : Inherits Attribute
     Private mImg As Image
     Private mImgX As Int64
     Private mImgY As Int64
+    Private Shared Images As New Collections.Generic.Dictionary(Of String, Image)
 #End Region
 End Class
 ''' <summary>
@@ -304,6 +307,7 @@ Public Class LedDisp : Inherits Attribute
         ' Longer text keeps only its leftmost Length characters.
         If Value.Length > CDbl(mLen) Then Value = Left(Value, CInt(mLen))
         Canvas.DrawString(Value, newFont, newBrush, CSng(mImgX), CSng(mImgY))
+        newFont.Dispose() : newBrush.Dispose()
         Return Nothing
     End Function
     Public Function Draw(ByVal Canvas As Graphics, ByVal Value As Int64) As Object
@@ -328,6 +332,7 @@ Public Class LedDisp : Inherits Attribute
         Dim newFont As Font = New Font(FontFamily.GenericSansSerif, 3, FontStyle.Bold)
         Dim newBrush As New SolidBrush(mColor)
         Canvas.DrawString(Sign & curOut, newFont, newBrush, CSng(mImgX), CSng(mImgY))
+        newFont.Dispose() : newBrush.Dispose()
         Return Nothing
     End Function
 
@@ -486,13 +491,15 @@ Public Class FltCtrls : Inherits Attribute
                 Dim newBrush As Brush = New SolidBrush(Text_Color)
                 Dim newFont As Font = AppSettings.CTRL_Font
                 Canvas.DrawString(outText, newFont, newBrush, CSng(X), CSng(Y))
+                newBrush.Dispose()
             End If
         Else
             ' The bar length scales the raw value, not the value minus Min. With Height 100, Min
             ' 0, Max 50 and value 25 this gives -50, a bar 50 pixels upward. Max must differ from
-            ' Min, otherwise CInt of the infinite quotient throws OverflowException.
+            ' Min, otherwise CInt of the infinite quotient throws OverflowException. Without a
+            ' second value the second bar has no length.
             Dim curY As Integer = CInt(((-1) * Height) / (Max - Min) * Value)
-            Dim curY2 As Integer = CInt(((-1) * Height) / (Max - Min) * Value2)
+            Dim curY2 As Integer = If(Value2 = Int32.MinValue, 0, CInt(((-1) * Height) / (Max - Min) * Value2))
             If Invert Then
                 curY = curY * -1
                 curY2 = curY2 * -1
@@ -506,7 +513,7 @@ Public Class FltCtrls : Inherits Attribute
             If Invert And Min = 0 Then curTop = Y
             Dim curBrush As Brush = New SolidBrush(Bar1_Color)
             ' The alternative colour applies only when the value equals Max exactly, not above it.
-            If HasMaxColor And Value = Max Then curBrush = New SolidBrush(MaxColor)
+            If HasMaxColor And Value = Max Then curBrush.Dispose() : curBrush = New SolidBrush(MaxColor)
             ' Only the full constructor can turn filling off, leaving just the reference line.
             If Bar1_Fill Then
                 Dim Bar1 As New Rectangle(X, curTop, Width, curY)
@@ -518,9 +525,22 @@ Public Class FltCtrls : Inherits Attribute
                 End If
                 Canvas.FillRectangle(curBrush, Bar1)
             End If
+            curBrush.Dispose()
 
-            ' Drawn after the bar so the reference line stays visible over the fill.
-            If HasRefLine Then Canvas.DrawLine(New Pen(RefLine_Color), X, curTop, X + Width - 1, curTop)
+            ' The second bar grows from the same baseline, filled or as an outline.
+            If HasBar2 And Value2 <> Int32.MinValue Then
+                Dim Bar2 As New Rectangle(X, Math.Min(curTop, curTop + curY2), Width, Math.Abs(curY2))
+                Using Bar2Brush As New SolidBrush(Bar2_Color), Bar2Pen As New Pen(Bar2_Color)
+                    If Bar2_Fill Then Canvas.FillRectangle(Bar2Brush, Bar2) Else Canvas.DrawRectangle(Bar2Pen, Bar2)
+                End Using
+            End If
+
+            ' Drawn after the bars so the reference line stays visible over the fill.
+            If HasRefLine Then
+                Using RefPen As New Pen(RefLine_Color)
+                    Canvas.DrawLine(RefPen, X, curTop, X + Width - 1, curTop)
+                End Using
+            End If
         End If
         Return Nothing
     End Function

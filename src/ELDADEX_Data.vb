@@ -684,13 +684,13 @@ Public Class ELDADEX_Data
                 RADIO_VOR2_ID = GetValStr(ELDADEX_Ident_Arry, ELDADEX_Ident_Offset, &H301F, 6)
                 RADIO_VOR2_NAME = GetValStr(ELDADEX_Ident_Arry, ELDADEX_Ident_Offset, &H3025, 25)
                 RADIO_VOR2_LAT = GetVal(Radio_Misc_Arry, Radio_Misc_Offset, &H858, 4, 0, True) * 90 / 10001750
-                RADIO_VOR2_LON = GetVal(Radio_Misc_Arry, Radio_Misc_Offset, &H868, 4, 0, True) * 360 / (65536.0# * 65536.0#)
-                RADIO_VOR2_ELEV = GetVal(Radio_Misc_Arry, Radio_Misc_Offset, &H86C, 4, 0, True)   'in meters
+                RADIO_VOR2_LON = GetVal(Radio_Misc_Arry, Radio_Misc_Offset, &H860, 4, 0, True) * 360 / (65536.0# * 65536.0#)
+                RADIO_VOR2_ELEV = GetVal(Radio_Misc_Arry, Radio_Misc_Offset, &H868, 4, 0, True)   'in meters
 
                 RADIO_NAV2_LOC_NEEDLE = GetVal(ELDADEX_737_Settings_Arry, ELDADEX_737_Settings_Offset, &HC59, 1, , True)
                 RADIO_NAV2_GD_NEEDLE = GetVal(ELDADEX_737_Settings_Arry, ELDADEX_737_Settings_Offset, &HC6E, 1, , True)
                 RADIO_NAV2_BC_FLAG = GetVal(ELDADEX_737_Settings_Arry, ELDADEX_737_Settings_Offset, &HC5A, 1)
-                RADIO_NAV2_TO_FROM_FLAG = GetVal(ELDADEX_737_Settings_Arry, ELDADEX_737_Settings_Offset, &HC6F, 1)
+                RADIO_NAV2_TO_FROM_FLAG = GetVal(ELDADEX_737_Settings_Arry, ELDADEX_737_Settings_Offset, &HC5B, 1)
                 RADIO_NAV2_GS_FLAG = GetVal(ELDADEX_737_Settings_Arry, ELDADEX_737_Settings_Offset, &HC6F, 1) <> 0
                 RADIO_NAV2_OBS = GetVal(ELDADEX_737_Settings_Arry, ELDADEX_737_Settings_Offset, &HC5E, 2)
                 If RADIO_NAV2_OBS = 360 Then RADIO_NAV2_OBS = 0
@@ -802,7 +802,7 @@ Public Class ELDADEX_Data
                 If LL = 1 Then AIR_ON_CRASH = True Else AIR_ON_CRASH = False
 
                 ' A signed byte, so a raw 200 reads as -56.
-                AIR_TURN_BALL = GetVal(ELDADEX_Radios_Arry, ELDADEX_Radios_Offset, &H36D, 1, , True)
+                AIR_TURN_BALL = GetVal(ELDADEX_Radios_Arry, ELDADEX_Radios_Offset, &H36E, 1, , True)
 
                 'Calculate altitude above ground
                 AIR_GROUND_ALT = GetIntVal(ELDADEX_AirportITV_Arry, ELDADEX_AirportITV_Offset, &H20) * 3.28084 / 256.0#

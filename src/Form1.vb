@@ -20,6 +20,7 @@ Public Class Form1
     Private COM_canContinue As Boolean = False
     Private COM_LEDVals(7, 3) As Byte
     Private COM_LEDDisps(7) As Double
+    Private Reading As Boolean = False
 #End Region
 
 #Region "Form procedures"
@@ -225,9 +226,12 @@ Public Class Form1
         'Refresh images
         For Each pmdgp In Prefixes.Values
             If Not pmdgp.VisualPanel Is Nothing Then
-                ' The drawn image replaces the panel picture. BackImg stays the clean template for
-                ' the next tick.
+                ' The drawn image replaces the panel picture, which is released together with this
+                ' tick's Graphics. BackImg stays the clean template for the next tick.
+                Dim OldImg As Image = pmdgp.VisualPanel.PanelImage
                 pmdgp.VisualPanel.PanelImage = pmdgp.Img
+                If OldImg IsNot Nothing Then OldImg.Dispose()
+                pmdgp.Graph.Dispose()
             End If
         Next
 
@@ -375,10 +379,11 @@ Public Class Form1
         moRS232.RxBufferThreshold = 1
         COM_canContinue = False
         moRS232.Write(b)
-        ' Returns only after moRS232_CommEvent sets COM_canContinue, on received data or an empty
-        ' transmit buffer. DoEvents keeps the message loop running while it waits, so timer ticks
-        ' can run inside this call.
-        While Not COM_canContinue
+        ' Returns after moRS232_CommEvent sets COM_canContinue, on received data or an empty
+        ' transmit buffer, or when the port's timeout has passed without either. DoEvents keeps the
+        ' message loop running while it waits; TimerRead_Tick skips the ticks that come meanwhile.
+        Dim WaitUntil As Date = Now.AddMilliseconds(moRS232.Timeout)
+        While Not COM_canContinue And Now < WaitUntil
             Application.DoEvents()
         End While
     End Sub
@@ -584,7 +589,14 @@ Public Class Form1
     End Sub
 
     Private Sub TimerRead_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerRead.Tick
-        ReadELDADEX()
+        ' A tick that comes while ReadELDADEX waits for the COM module does not read again.
+        If Reading Then Exit Sub
+        Reading = True
+        Try
+            ReadELDADEX()
+        Finally
+            Reading = False
+        End Try
         Application.DoEvents()
     End Sub
 
@@ -593,7 +605,7 @@ Public Class Form1
 
     Private Sub Form1_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
         Try
-            moRS232.Close()
+            If moRS232 IsNot Nothing Then moRS232.Close()
             moRS232 = Nothing
             PM.Close()
             PM = Nothing

@@ -190,6 +190,7 @@ Public Class WndPanel
       reg.SetValue("Enabled", Me.Enabled)
       reg.SetValue("Visible", Me.Visible)
       reg.SetValue("UpDown", CInt(mUpDown))
+      reg.Close()
     End Sub
 
 	Private Sub LoadState()
@@ -233,6 +234,7 @@ Public Class WndPanel
             Me.lbl_c_UpDn.Text = ChrW(&H82)
             mUpDown = enumUpDn.Up
          End If
+         reg.Close()
       End If
    End Sub
 
@@ -310,6 +312,7 @@ Public Class WndPanel
       Me.Top = movePnl.Top
       Me.Left = movePnl.Left
       movePnl.Visible = False
+      movePnl.Dispose()
       movePnl = Nothing
       isMove = False
       Me.Cursor = Cursors.Default
@@ -454,6 +457,7 @@ Public Class WndPanel
          Me.Height = movePnl.Height
          Me.Width = movePnl.Width
          movePnl.Visible = False
+         movePnl.Dispose()
          movePnl = Nothing
          isResizeDn = False
          Me.Cursor = Cursors.Default

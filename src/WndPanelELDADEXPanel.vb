@@ -208,7 +208,7 @@ Public Class WndPanelELDADEXPanel
 
                                         InVal += FSUIPC_Offset
 
-                                        If sBCD.EndsWith("0") Or sBCD.EndsWith("5") And lastMouseBttn = MouseButtons.Left Then InVal -= 5
+                                        If (sBCD.EndsWith("0") Or sBCD.EndsWith("5")) And lastMouseBttn = MouseButtons.Left Then InVal -= 5
 
                                         InVal = CInt(InVal / 10)
 
@@ -216,7 +216,9 @@ Public Class WndPanelELDADEXPanel
                                         InVal += FSUIPC_Offset
                                     End If
 
-                                    sVal = CStr(InVal)
+                                    ' Four digits, right-aligned: 805 is written as 0805, and a
+                                    ' carry past 9999 is dropped.
+                                    sVal = Strings.Right("000" & CStr(InVal), 4)
 
                                     BCD(0) = 0
                                     BCD(1) = 0
@@ -248,8 +250,8 @@ Public Class WndPanelELDADEXPanel
                                 Case AttrType.TypeByte
                                     Dim b1 As Byte = CByte(Attr.GetValue(Me.ELDADEX))
 
-                                    ' A sum outside 0 to 255 makes CByte throw, and nothing is
-                                    ' written.
+                                    ' A sum outside 0 to 255 writes nothing.
+                                    If b1 + FSUIPC_Offset < 0 Or b1 + FSUIPC_Offset > 255 Then Exit Select
                                     b1 = CByte(b1 + FSUIPC_Offset)
 
                                     Dim BCD(0) As Byte : BCD(0) = b1

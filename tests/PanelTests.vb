@@ -19,6 +19,7 @@ Public Class PanelTests
         Using f As Form1 = StartForm()
             Dim P As WndPanel = f.wpnl_MIP_Panel
             Dim Height As Integer = P.Height
+            Dim Controls As Integer = f.Controls.Count
             Raise(P.lbl_c_UpDn, "OnClick", EventArgs.Empty)
             Assert.Equal(P.pnl_Caption.Height + 4, P.Height)
             Raise(P.lbl_c_UpDn, "OnClick", EventArgs.Empty)
@@ -38,6 +39,8 @@ Public Class PanelTests
             Raise(P.pnl_Main, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, P.Width + 28, 40, 0))
             Raise(P.pnl_Main, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, P.Width + 28, 40, 0))
             Assert.Equal(Width, P.Width)
+            ' The outlines that followed the mouse are gone.
+            Assert.Equal(Controls, f.Controls.Count)
             Raise(P.lbl_c_UpDn, "OnClick", EventArgs.Empty)
             Raise(f.wpnl_EFIS_Panel.lbl_c_Close, "OnClick", EventArgs.Empty)
             Assert.False(f.wpnl_EFIS_Panel.Visible)

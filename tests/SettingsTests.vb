@@ -32,6 +32,9 @@ Public Class SettingsTests
                 Assert.Equal("Directory /no/such/folder doesn't exist", Err.GetBaseException.Message)
                 Assert.Equal(10, New AppSettings().Track_Refresh_Rate)
                 Assert.Equal(Color.Navy, New AppSettings().Console_BackColor)
+                ' A kept set without a Boolean value, as from an older version, still loads.
+                Application.UserAppDataRegistry.CreateSubKey("Settings").DeleteValue("Show_Fir_Name")
+                Assert.Equal(Color.Navy, New AppSettings().Console_BackColor)
             Finally
                 RemoveHandler AppSettings.SettingChanged, Count
                 Edit(f, "Console_BackColor", Color.Black)

@@ -40,6 +40,10 @@ Public Class SimulatorLinkTests
             Dim Img As Bitmap = f.wpnl_MCP_Panel.PanelImage
             Assert.True(Pixels(Img, 212, 11) > 0, "heading display drawn")
             Assert.Equal(0, Pixels(Img, 139, 11))
+            ' The next tick's picture replaces this one, which is released.
+            Pump(1000)
+            Assert.NotSame(Img, f.wpnl_MCP_Panel.PanelImage)
+            Assert.ThrowsAny(Of ArgumentException)(Function() Img.Width)
             f.bttn_Stop.PerformClick()
             Poke(&H34E, &H50, &H21)
             Pump(1500)
@@ -49,8 +53,22 @@ Public Class SimulatorLinkTests
 
     <Fact>
     Public Sub ReadDecodesSignedBcdMaskedDarkAndFlapValues()
+        ' NAV2 FROM with its glideslope alive, the ball 56 left, VOR1 at 100 m and VOR2 at 90 E, 200 m.
+        Poke(&HC5B, 2)
+        Poke(&HC6F, 1)
+        Poke(&H36E, 200)
+        Poke(&H86C, 100, 0, 0, 0)
+        Poke(&H860, 0, 0, 0, &H40)
+        Poke(&H868, 200, 0, 0, 0)
         Dim PM As New ELDADEX_Data
         PM.Read()
+        Assert.Equal(ELDADEX_Data.enum_RADIO_NAV_TO_FROM_FLAG.NAV_FROM, PM.RADIO_NAV2_TO_FROM_FLAG)
+        Assert.True(PM.RADIO_NAV2_GS_FLAG)
+        Assert.Equal(-56, PM.AIR_TURN_BALL)
+        Assert.False(PM.AIR_ON_OVERSPEED)
+        Assert.Equal(100, PM.RADIO_VOR1_ELEV)
+        Assert.Equal(90, PM.RADIO_VOR2_LON)
+        Assert.Equal(200, PM.RADIO_VOR2_ELEV)
         Assert.Equal(-500, PM.MCP_VS_DISP)
         Assert.Equal(0, PM.MCP_HDG_DISP)
         Assert.Equal(12000, PM.MCP_ALT_DISP)
@@ -97,6 +115,11 @@ Public Class SimulatorLinkTests
             Click(f.wpnl_RADIO_Panel.pic, 70, 86)
             Assert.Equal(2, Peek(&H3123, 1)(0))
             Assert.Contains("0x3123 - 2(NAV1 SWITCH)", f.sbar.Panels(2).Text)
+            ' NAV1 SBY 108.00 plus 50 kHz keeps its leading zero: 108.05.
+            Poke(&H311E, 0, &H8)
+            ReadOnce(f)
+            Click(f.wpnl_RADIO_Panel.pic, 120, 100)
+            Assert.Equal(New Byte() {&H5, &H8}, Peek(&H311E, 2))
         End Using
     End Sub
 
@@ -145,6 +168,21 @@ Public Class SimulatorLinkTests
                 Settings.Tracking_Enabled = False
                 Settings.StoreSettings()
             End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BarsDrawFromTheirBaseline()
+        Using Img As New Bitmap(10, 30), g As Graphics = Graphics.FromImage(Img)
+            ' A bar 20 high for the range 0 to 10: the value 5 fills 10 pixels above the baseline.
+            Dim Bar As New FltCtrls(0, 0, 5, 20, "White", 0, 10)
+            Bar.Draw(g, 5)
+            Assert.Equal(Color.White.ToArgb, Img.GetPixel(2, 15).ToArgb)
+            Assert.NotEqual(Color.White.ToArgb, Img.GetPixel(2, 5).ToArgb)
+            ' An unfilled first bar and a filled red second bar of 8.
+            Dim Two As New FltCtrls(0, 0, 5, 20, "White", False, "Red", True, "Second", 0, 10, 0, "Blue")
+            Two.Draw(g, 5, 8)
+            Assert.Equal(Color.Red.ToArgb, Img.GetPixel(2, 8).ToArgb)
         End Using
     End Sub
 End Class
