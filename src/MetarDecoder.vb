@@ -165,7 +165,7 @@ Public Class MetarDecoder
                 _Full = ""
             ElseIf _Full <> "" Then
                 s = (m.Groups(Prefix & "windDir").Value)
-                If s.ToUpper = "VBR" Then
+                If s.ToUpper = "VRB" Then
                     isVariable = True
                 Else
                     isVariable = False
@@ -376,11 +376,11 @@ Public Class MetarDecoder
             Trend = ""
             ' The max and trend groups are optional, so their capture lists can be shorter than
             ' the runway list and can't be indexed by Idx. Each candidate is accepted only if it
-            ' follows "/value V" inside this runway's own text.
+            ' follows "/", the prefix, the value and "V" inside this runway's own text.
             For i = 0 To m.Groups(Prefix & "visibilityRwyMax").Captures.Count - 1
                 ss = m.Groups(Prefix & "visibilityRwyMax").Captures(i).Value
                 If ss <> "" Then
-                    If sMax.IndexOf("/" & s & "V" & ss) >= 0 Then
+                    If sMax.IndexOf("/" & Modifier & s & "V" & ss) >= 0 Then
                         VisibilityMax = CStr(ss)
                         Exit For
                     End If
@@ -396,9 +396,9 @@ Public Class MetarDecoder
                         ' VisibilityMax is an Integer, so leading zeros are gone, and a nonzero
                         ' value counts as True here. NumStr restores four digits (800 → "0800") so
                         ' the text "/0600V0800U" can be matched.
-                        sdiff = "/" & s & "V" & NumStr(VisibilityMax, 4)
+                        sdiff = "/" & Modifier & s & "V" & NumStr(VisibilityMax, 4)
                     Else
-                        sdiff = "/" & s
+                        sdiff = "/" & Modifier & s
                     End If
                     If sMax.IndexOf(sdiff & ss) >= 0 Then
                         Trend = ss
@@ -478,7 +478,7 @@ Public Class MetarDecoder
                 End With
             Next
             For i = 0 To FoundCount - 1
-                Dim l As New MetarVisibility(m, False, Prefix, CByte(i))
+                Dim l As New MetarVisibility(m, False, Prefix, CByte(i), Ref)
                 With l
                     If Ref = "" Or (Ref <> "" And Ref.IndexOf(._Full) >= 0) Then
                         If Not Visibility Is Nothing Then
@@ -755,7 +755,7 @@ Public Class MetarDecoder
                     If CB = "CB" Then s = s & " " & Trans("Cumulonimbus")
                     If CB = "TCU" Then s = s & " " & Trans("Towering Cumulus")
                 Else
-                    s = s & " vert. visibility " & Visibility & "m"
+                    s = s & " vert. visibility " & Visibility * 100 & "ft"
                 End If
                 Return s
             Else
@@ -1496,7 +1496,10 @@ Public Class MetarDecoder
                 End Select
 
                 sDepth = Trans("Depth") & " "
+                ' "//" is matched first: the numeric cases would convert it and throw.
                 Select Case DepositDepth
+                    Case "//"
+                        sDepth = sDepth & Trans("unknown")
                     Case CInt(0)
                         sDepth = sDepth & Trans("less than") & " 1mm"
                     ' 01 to 90 are millimetres. 92 to 98 step in 5 cm, so 94 gives (94 - 90) * 5 =
@@ -1505,12 +1508,12 @@ Public Class MetarDecoder
                         sDepth = sDepth & DepositDepth & "mm"
                     Case CInt(92) To CInt(98)
                         sDepth = sDepth & CDbl((CDbl(DepositDepth) - 90) * 5) & "cm"
-                    Case "//"
-                        sDepth = sDepth & Trans("unknown")
                 End Select
 
                 sBraking = ""
                 Select Case Braking
+                    Case "//"
+                        sBraking &= Trans("braking action") & " " & Trans("unknown")
                     Case CInt(0) To CInt(90)
                         ' 00 to 90 is a friction coefficient in hundredths. NumStr restores the
                         ' zero lost by CDbl, so 5 prints as "0.05" and 35 as "0.35", which is
@@ -1542,8 +1545,6 @@ Public Class MetarDecoder
                         sBraking &= Trans("braking action") & " " & Trans("good")
                     Case "99"
                         sBraking &= Trans("braking action") & " " & Trans("unreliable")
-                    Case "//"
-                        sBraking &= Trans("braking action") & " " & Trans("unknown")
                 End Select
 
                 Return s & ": " & sDeposit & "; " & sContamination & "; " & sDepth & "; " & sBraking
@@ -1836,7 +1837,7 @@ Public Class MetarDecoder
                 "(?<issuedOn>(?<issueDay>\d{2})(?<issueTime>\d{4})Z)[ ]" & vbLf & vbCr & _
                 "(?<validTo>(?<validToDay>\d{2})(?<validToTime>\d{4})[ ])?" & vbLf & vbCr & _
                 "((?<isAuto>AUTO|COR)[ ])?" & vbLf & vbCr & _
-                "(?<wind>(?<windDir>VBR|\d{3})((?<windSpdOver>P)?(?<windSpd>\d{2}))(?<isWindMax>G(?<winMaxOver>P)?(?<windMaxSpd>\d{2}))?(?<windSpdUnit>KT|KMH|MPS))[ ]((?<windVbrFrom>\d{3})V(?<windVbrTo>\d{3})[ ])?" & vbLf & vbCr & _
+                "(?<wind>(?<windDir>VRB|\d{3})((?<windSpdOver>P)?(?<windSpd>\d{2}))(?<isWindMax>G(?<windMaxOver>P)?(?<windMaxSpd>\d{2}))?(?<windSpdUnit>KT|KMH|MPS))[ ]((?<windVbrFrom>\d{3})V(?<windVbrTo>\d{3})[ ])?" & vbLf & vbCr & _
                 "((?<isCAVOK>CAVOK)[ ]|" & vbLf & vbCr & _
                 " (?<_noCAVOK>" & vbLf & vbCr & _
                 "   (?<_visibility>" & vbLf & vbCr & _
@@ -1886,12 +1887,12 @@ Public Class MetarDecoder
                 "(?<_trend>(?<isNOSIG>NOSIG)|" & vbLf & vbCr & _
                 "(" & vbLf & vbCr & _
                 "(?<trendCol>(" & vbLf & vbCr & _
-                "  (?<trendProbability>(PROB)(\d{2})[ ])?" & vbLf & vbCr & _
+                "  (PROB(?<trendProbability>\d{2})[ ])?" & vbLf & vbCr & _
                 "  (?<trendType>BECMG|TEMPO)[ ])" & vbLf & vbCr & _
                 "  (FM(?<trendFrom>\d{4})[ ])?(TL(?<trendUntil>\d{4})[ ])?(AT(?<trendAt>\d{4})[ ])?" & vbLf & vbCr & _
                 "  (" & vbLf & vbCr & _
                 vbLf & vbCr & _
-                "(?<trendwind>(?<trendwindDir>VBR|\d{3})((?<trendwindSpdOver>P)?(?<trendwindSpd>\d{2}))(?<trendisWindMax>G(?<trendwindMaxOver>P)?(?<trendwindMaxSpd>\d{2}))?(?<trendwindSpdUnit>KT|KMH|MPS))[ ]((?<trendwindVbrFrom>\d{3})V(?<trendwindVbrTo>\d{3})[ ])?" & vbLf & vbCr & _
+                "(?<trendwind>(?<trendwindDir>VRB|\d{3})((?<trendwindSpdOver>P)?(?<trendwindSpd>\d{2}))(?<trendisWindMax>G(?<trendwindMaxOver>P)?(?<trendwindMaxSpd>\d{2}))?(?<trendwindSpdUnit>KT|KMH|MPS))[ ]((?<trendwindVbrFrom>\d{3})V(?<trendwindVbrTo>\d{3})[ ])?" & vbLf & vbCr & _
                 ")?" & vbLf & vbCr & _
                 "((?<trendisCAVOK>CAVOK)[ ]|" & vbLf & vbCr & _
                 " (" & vbLf & vbCr & _

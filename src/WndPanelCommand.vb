@@ -230,6 +230,8 @@ Partial Public Class WndPanelCommand
             regkAppdata = appdata.CreateSubKey("CommandConsole")
             regkAppdata = regkAppdata.CreateSubKey("CommandMemory")
             regkAppdata.SetValue("Cmd" & idx, Me.tb_Cmd.Text)
+            regkAppdata.Close()
+            appdata.Close()
 
         Else
             Me.tb_Cmd.Text = Me.StoredCommands(idx)
@@ -479,9 +481,10 @@ Partial Public Class WndPanelCommand
                 Dim outval2(0) As Byte
 
 
-                ' The frequency text is read by position, so it must look like "124.350":
-                ' characters 2, 3, 5 and 6 must each be a single digit or CByte throws. The
-                ' leading "1" and everything after the sixth character are dropped.
+                ' The frequency text is read by position, so it is first laid out as "124.350":
+                ' "124.35" and "124.3" get their missing zeros. Characters 2, 3, 5 and 6 are then
+                ' digits; the leading "1" and everything after the sixth character are dropped.
+                freq = Format(Conversion.Val(freq), "000.000")
                 val(0) = CByte(Mid(freq, 2, 1))
                 val(1) = CByte(Mid(freq, 3, 1))
                 val(2) = CByte(Mid(freq, 5, 1))
@@ -599,6 +602,8 @@ OutOfHere:
                 End If
             Next icontrol
         Next idx
+        regkAppdata.Close()
+        appdata.Close()
     End Sub
 
     Private Sub tb_Cmd_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tb_Cmd.KeyPress

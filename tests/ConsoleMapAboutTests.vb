@@ -39,6 +39,14 @@ Public Class ConsoleMapAboutTests
         Assert.Contains("Wind: 10KT to 25KT 250DEG" & vbCrLf & "Visibility: 4000m; " & vbCrLf & "Weather: Light Rain; Clouds: broken 1200ft; overcast 3000ft; " & vbCrLf & _
                         "QNH=1009hPa Temp: 8C Dew point: 6C", Text)
         Assert.Contains("Trend: temporary " & vbCrLf & "Visibility: 2000m; ", Text)
+        ' Variable wind, runway visual range below 600 m rising to 1000 m, vertical visibility,
+        ' runway states with unknown depth and braking, and a trend with a probability.
+        Dim Fog As String = New MetarDecoder("METAR EDDF 151250Z VRB03KT 0800 R25/M0600V1000U FG VV002 08/06 Q1009 2529//95 252901// PROB30 TEMPO 2000 ").DecodedMetar.ToString
+        Assert.Contains("Wind: 3KT variable direction" & vbCrLf & "Visibility: 800m;  RWY25 - less than 600m to 1000m  raise; ", Fog)
+        Assert.Contains("Clouds:  vert. visibility 200ft; ", Fog)
+        Assert.Contains("Depth unknown; braking action good" & vbCrLf, Fog)
+        Assert.Contains("Depth 1mm; braking action unknown" & vbCrLf, Fog)
+        Assert.Contains("Trend: temporary Probability 30% " & vbCrLf, Fog)
         Dim Folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(Folder)
         Dim Before As String = Environment.CurrentDirectory

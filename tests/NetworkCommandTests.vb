@@ -37,7 +37,8 @@ Public Class NetworkServerFixture
         Put("metar.ivao.test/metar.php?id=EDDF", "EDDF 151250Z 25010KT 9999 FEW030 12/08 Q1013 NOSIG" & vbLf)
         Put("weather.noaa.gov/cgi-bin/mgetmetar.pl?cccc=EDDF", "<html><body><p><font face=""courier"" size = ""5"">" & vbLf & "EDDF 151220Z 24008KT CAVOK 11/07 Q1014" & vbLf & "</font></p></body></html>")
         Put("usa-s1.vatsim.net/data/status.txt", "url0=http://data.vatsim.test/vatsim-data.txt" & vbLf)
-        Put("data.vatsim.test/vatsim-data.txt", "!CLIENTS" & vbLf & Client("0", "KJFK_GND", "3", "ATC", "4", "121.900", "5", "40.6", "6", "-73.8") & vbLf)
+        Put("data.vatsim.test/vatsim-data.txt", "!CLIENTS" & vbLf & Client("0", "KJFK_GND", "3", "ATC", "4", "121.900", "5", "40.6", "6", "-73.8") & vbLf & _
+            Client("0", "EGLL_TWR", "3", "ATC", "4", "118.5", "5", "51.5", "6", "-0.5") & vbLf)
         Dim Probe As New TcpListener(Net.IPAddress.Loopback, 0)
         Probe.Start()
         Port = CType(Probe.LocalEndpoint, Net.IPEndPoint).Port
@@ -140,6 +141,9 @@ Public Class NetworkCommandTests
             Pump(1500)
             Assert.Equal("119.90", DataValue(f.wpnl_RADIO_Data, "RADIO_COM1_FREQ"))
             Assert.Equal("No frequency for DLH123", Console(f, "TUNE DLH123"))
+            ' A frequency given with one decimal.
+            Assert.Equal("COM1 -> 118.5 MHz", Console(f, "TUNE EGLL_TWR V"))
+            Assert.Equal(New Byte() {&H50, &H18}, Peek(&H34E, 2))
         End Using
     End Sub
 
