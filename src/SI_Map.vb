@@ -135,13 +135,18 @@ Public Class SI_Map
                     End If
                 End If
             Next
+            ' The last polygon ends with the file.
+            If tP IsNot Nothing Then
+                If Polys Is Nothing Then ReDim Polys(0) Else ReDim Preserve Polys(Polys.Length)
+                Polys(Polys.Length - 1) = tP
+            End If
         End If
     End Sub
 
     Public Sub ReadFIRs(ByVal FilePth As String)
         If File.Exists(FilePth) Then
             Dim FInfo As FileInfo = New FileInfo(FilePth)
-            Dim FIRFile As New StreamReader(FInfo.FullName)
+            Using FIRFile As New StreamReader(FInfo.FullName)
             Dim Ln As String = FIRFile.ReadLine
             Dim Defs() As String
             While Ln IsNot Nothing
@@ -179,7 +184,7 @@ Public Class SI_Map
                 FIRs(FIRs.Length - 1) = F
                 Ln = FIRFile.ReadLine
             End While
-            FIRFile.Close()
+            End Using
         End If
     End Sub
 
@@ -190,10 +195,14 @@ Public Class SI_Map
         ' earlier ones.
         If ClearBefore Then DrawPanel.Clear(AppSettings.MAP_Water_Color)
         If Polys IsNot Nothing Then
-            DrawPolys(Polys, DrawPanel, New Pen(AppSettings.MAP_CoastLine_Color))
+            Using CoastPen As New Pen(AppSettings.MAP_CoastLine_Color)
+                DrawPolys(Polys, DrawPanel, CoastPen)
+            End Using
         End If
         If FIRs IsNot Nothing Then
-            DrawPolys(FIRs, DrawPanel, New Pen(AppSettings.MAP_FIR_Color))
+            Using BoundaryPen As New Pen(AppSettings.MAP_FIR_Color)
+                DrawPolys(FIRs, DrawPanel, BoundaryPen)
+            End Using
         End If
         If AppSettings.TRK_Enabled And TRK IsNot Nothing Then
             ' DrawLines needs at least two points.
@@ -208,11 +217,14 @@ Public Class SI_Map
                     ' Y is subtracted because screen Y grows downward.
                     LinePts(I).Y = Y + ((Y_Ref - TRK(I).Y) / PxScale)
                 Next
-                DrawPanel.DrawLines(New Pen(AppSettings.MAP_TRK_Color), LinePts)
-                ' A 2x2 circle marks the newest track point.
-                DrawPanel.DrawEllipse(New Pen(AppSettings.MAP_TRK_Color), LinePts(LinePts.Length - 1).X - 1, LinePts(LinePts.Length - 1).Y - 1, 2, 2)
+                Using TRKPen As New Pen(AppSettings.MAP_TRK_Color)
+                    DrawPanel.DrawLines(TRKPen, LinePts)
+                    ' A 2x2 circle marks the newest track point.
+                    DrawPanel.DrawEllipse(TRKPen, LinePts(LinePts.Length - 1).X - 1, LinePts(LinePts.Length - 1).Y - 1, 2, 2)
+                End Using
             End If
         End If
+        DrawPanel.Dispose()
     End Sub
 
     ''' <summary>
@@ -278,6 +290,7 @@ Public Class SI_Map
                         End Select
                         ' The fill comes first so the outline is drawn over it.
                         If .PolyType <> 0 Then g.FillPolygon(Brde, FilledPts)
+                        If .PolyType = 1 Or .PolyType = 2 Then Brde.Dispose()
                         ' This changes the caller's pen.
                         LinePen.DashStyle = LineStyle
                         g.DrawPolygon(LinePen, FilledPts)
@@ -285,7 +298,9 @@ Public Class SI_Map
                             Dim Pt As New PointF
                             Pt.X = CenterX + ((.RefX - X_Ref) / PxScale)
                             Pt.Y = CenterY + ((Y_Ref - .RefY) / PxScale)
-                            g.DrawString(.Name, Pnl.Font, New SolidBrush(AppSettings.MAP_FIR_Color), Pt)
+                            Using NameBrush As New SolidBrush(AppSettings.MAP_FIR_Color)
+                                g.DrawString(.Name, Pnl.Font, NameBrush, Pt)
+                            End Using
                         End If
                     End If
                 End If

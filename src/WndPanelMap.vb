@@ -75,13 +75,13 @@ Public Class WndPanelMap
     End Sub
 
     Private Sub ud_Scale_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ud_Scale.KeyPress
-        If e.KeyChar = Chr(10) Then
+        If e.KeyChar = Chr(13) Then
             If IsNumeric(ud_Scale.Text) Then ud_Scale.Value = ud_Scale.Text
         End If
     End Sub
 
     Private Sub ud_Density_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ud_Density.KeyPress
-        If e.KeyChar = Chr(10) Then
+        If e.KeyChar = Chr(13) Then
             If IsNumeric(ud_Density.Text) Then ud_Density.Value = ud_Density.Text
         End If
     End Sub

@@ -65,13 +65,12 @@ Public Class ConsoleMapAboutTests
     Public Sub MapDrawsTheSiteInfoAndFollowsItsControls()
         Dim Folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(Folder)
-        ' A ground polygon of 40 points around 30 degrees from 0, 0, then the closing marker.
+        ' A ground polygon of 40 points around 30 degrees from 0, 0, the last in the file.
         Using w As New BinaryWriter(File.Create(Path.Combine(Folder, "worldmap.dat")))
             w.Write(-1) : w.Write(1)
             For i As Integer = 0 To 39
                 w.Write(CInt(30000000 * Math.Cos(i * Math.PI / 20))) : w.Write(CInt(30000000 * Math.Sin(i * Math.PI / 20)))
             Next
-            w.Write(-1) : w.Write(0)
         End Using
         File.WriteAllLines(Path.Combine(Folder, "fir.dat"), New String() {"TEST,4,-5,-5,5,5,0,0,0", "-5,-5", "-5,5", "5,5", "5,-5"})
         Dim Settings As New AppSettings
