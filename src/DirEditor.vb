@@ -26,9 +26,11 @@ Public Class DirEditor
 			dirBrowser.ShowNewFolderButton = False
 			dirBrowser.Description = "Browse for directory you want to set"
 			result = dirBrowser.ShowDialog
+			Dim SelectedPath As String = dirBrowser.SelectedPath
+			dirBrowser.Dispose()
 
 			If result = System.Windows.Forms.DialogResult.OK Then
-				Return dirBrowser.SelectedPath
+				Return SelectedPath
 			Else
 				' Cancel returns the old value, leaving the property unchanged.
 				Return value
