@@ -68,7 +68,7 @@ Public Class ELDADEX_EFIS_MCP
     End Sub
     Sub Read()
         'FSUIPC protocol variables
-        Dim dwResult As Integer, bytesRead As Integer
+        Dim dwResult As Integer
         Dim InpArry(255) As Byte ' Read Array
         Dim StartOffs As Integer
         Dim OutpArry(255) As Byte ' Read Array
@@ -202,8 +202,6 @@ Public Class ELDADEX_EFIS_MCP
     ''' </summary>
     Private Sub ReadEFIS()
 
-        'FSUIPC protocol variables
-        Dim dwResult As Integer, bytesRead As Integer
         Dim ReadByteArray As Byte
         Dim OutWordArray As Integer
         Dim OutDwordArray As Integer
@@ -247,8 +245,6 @@ Public Class ELDADEX_EFIS_MCP
     End Sub
     Private Sub ReadOther()
 
-        'FSUIPC protocol variables
-        Dim dwResult As Integer, bytesRead As Integer
         Dim ReadByteArray As Byte
         Dim OutWordArray As Integer
         Dim OutDwordArray As Integer
@@ -259,8 +255,6 @@ Public Class ELDADEX_EFIS_MCP
 
     End Sub
     Private Sub ReadMCP()
-        'FSUIPC protocol variables
-        Dim dwResult As Integer, bytesRead As Integer
         Dim ReadByteArray As Byte
         Dim OutWordArray As Integer
         Dim OutDwordArray As Integer
@@ -278,10 +272,6 @@ Public Class ELDADEX_EFIS_MCP
         ReadVal(&HC4E, ReadByteArray, OutWordArray, OutDwordArray)
         If OutWordArray = 360 Then OutWordArray = 0
         MCP_COURSE_DISP = OutWordArray
-
-
-        Dim OutpArry As LedInfoArry
-        Dim ByteArray(255) As Byte ' Read Array
 
         ReadVal(&H62BD, ReadByteArray, OutWordArray, OutDwordArray)
 
@@ -319,8 +309,6 @@ Public Class ELDADEX_EFIS_MCP
     Private Function ReadVal(ByVal Offs As Integer, ByRef out8bit As Byte, _
           ByRef out16bit As Short, ByRef out32bit As Integer) As Boolean
 
-        'Read MCP Int Val
-        Dim lobs As Integer
         '-------------------------------------
         'FSUIPC protocol variables
         Dim dwResult As Integer, bytesRead As Integer
@@ -364,8 +352,6 @@ Public Class ELDADEX_EFIS_MCP
         If System.IO.File.Exists(FileName) = True Then
             Dim lb() As String
             Dim i As Integer
-            Dim k As Integer
-            Dim lBufByte() As String
 
             Dim j As Integer
             Dim KeyCode As Integer

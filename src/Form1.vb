@@ -54,16 +54,12 @@ Public Class Form1
     Private Sub ReadVC()
         Dim fi As Reflection.FieldInfo
         Dim fii() As Reflection.FieldInfo
-        Dim lType As System.Type
-        Dim llt As Type
         Dim i, x As Integer
         Dim vcm As VisualControlMouse
 
-        llt = PM.GetType
-        fii = llt.GetFields
+        fii = PM.GetType.GetFields
         For i = 0 To fii.Length - 1
             fi = fii(i)
-            lType = fi.FieldType
             vcm = Reflection.CustomAttributeExtensions.GetCustomAttribute(Of VisualControlMouse)(fi)
             If Not vcm Is Nothing Then
                 'Add to visual controls array
@@ -89,20 +85,16 @@ Public Class Form1
     End Sub
 
     Private Sub ReadELDADEX()
-        Dim lassembly As System.Reflection.Assembly
-        lassembly = System.Reflection.Assembly.GetExecutingAssembly
         'Reads ELDADEX data
         PM.Read()
         Dim fi As Reflection.FieldInfo
         Dim fii() As Reflection.FieldInfo
         Dim lType As System.Type
-        Dim llt As Type
         Dim i As Integer
-        Dim fvalu, lrec As String
+        Dim fvalu As String
         Dim dummy As Object
         Dim pmdgp As ELDADEX_Data_Prefix
-        llt = PM.GetType
-        fii = llt.GetFields
+        fii = PM.GetType.GetFields
         fvalu = ""
 
         'Initialize prefix images
@@ -114,8 +106,6 @@ Public Class Form1
                 ' Every tick draws on a fresh clone of the untouched background. Drawing on the
                 ' previous image would leave stale LEDs and bitmaps behind.
                 pmdgp.Graph = Graphics.FromImage(pmdgp.Img)
-            End If
-            If Not pmdgp.DataPanel Is Nothing Then
             End If
         Next
 
@@ -667,7 +657,6 @@ Public Class Form1
     End Sub
 
     Private Sub moRS232_CommEvent(ByVal source As LanmeRio.Rs232, ByVal Mask As LanmeRio.Rs232.EventMasks) Handles moRS232.CommEvent
-        Dim s As String
         Dim b() As Byte
         'Handles COM port messages
 

@@ -1006,7 +1006,6 @@ Public Class MetarDecoder
             Dim iNum As Integer = m.Groups("oldweatherCol").Captures.Count
             WeatherCount = CByte(iNum)
             Dim i As Integer
-            Dim s As String
             For i = 0 To iNum - 1
                 Dim l As New MetarWeather(m, "old", i)
                 If Weather Is Nothing Then
