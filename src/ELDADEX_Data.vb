@@ -554,7 +554,7 @@ Public Class ELDADEX_Data
         Dim ELDADEX_SaitekFlaps_Arry(6) As Byte
 
         Dim ELDADEX_Aircraft_Offset As Integer = &H560
-        Dim ACoordMethod_Arry(128) As Byte
+        Dim ELDADEX_Aircraft_Arry(128) As Byte
 
         Dim ELDADEX_AirportITV_Offset As Integer = &H20
         Dim ELDADEX_AirportITV_Arry(4) As Byte
@@ -586,7 +586,7 @@ Public Class ELDADEX_Data
                 fs.FSUIPC_Get(Token_RadioMisc, 256, Radio_Misc_Arry)
                 fs.FSUIPC_Get(Token_Ident, 512, ELDADEX_Ident_Arry)
                 fs.FSUIPC_Get(Token_Surfaces, 2, ELDADEX_ControlSurfaces_Arry)
-                fs.FSUIPC_Get(Token_Aircraft, 128, ACoordMethod_Arry)
+                fs.FSUIPC_Get(Token_Aircraft, 128, ELDADEX_Aircraft_Arry)
                 fs.FSUIPC_Get(Token_Airport, 4, ELDADEX_AirportITV_Arry)
                 fs.FSUIPC_Get(Token_Saitek, 6, ELDADEX_SaitekFlaps_Arry)
 
@@ -745,30 +745,30 @@ Public Class ELDADEX_Data
                 ' rounds the variation to whole degrees.
                 AIR_MAG_VAR = GetVal(ELDADEX_Radios_Arry, ELDADEX_Radios_Offset, &H2A0, 2, 0, True) * 360 / 65536.0#
                 Dim LL As Long 'Temp variable to hold temp long data
-                LL = GetLongVal(ACoordMethod_Arry, ELDADEX_Aircraft_Offset, &H560)
+                LL = GetLongVal(ELDADEX_Aircraft_Arry, ELDADEX_Aircraft_Offset, &H560)
                 ' The 64-bit latitude is scaled so that 10001750 * 2^32 equals 90 degrees. The
                 ' sign is kept.
                 AIR_LAT = LL * 90.0# / (10001750.0# * 65536.0# * 65536.0#)
-                LL = GetLongVal(ACoordMethod_Arry, ELDADEX_Aircraft_Offset, &H568)
+                LL = GetLongVal(ELDADEX_Aircraft_Arry, ELDADEX_Aircraft_Offset, &H568)
                 ' The 64-bit longitude spans 2^64 for 360 degrees, so 2^62 is 90 degrees.
                 AIR_LON = LL * 360.0# / (65536.0# * 65536.0# * 65536.0# * 65536.0#)
                 ' Altitude comes in two parts: a signed whole number of metres here, and an
                 ' unsigned fraction at &H570 in units of 2^-32 m. A fraction of 2^31 adds 0.5 m.
-                LL = GetVal(ACoordMethod_Arry, ELDADEX_Aircraft_Offset, &H574, 4, 0, True)
+                LL = GetVal(ELDADEX_Aircraft_Arry, ELDADEX_Aircraft_Offset, &H574, 4, 0, True)
                 AIR_ALT = LL
-                LL = GetVal(ACoordMethod_Arry, ELDADEX_Aircraft_Offset, &H570, 4)
+                LL = GetVal(ELDADEX_Aircraft_Arry, ELDADEX_Aircraft_Offset, &H570, 4)
                 AIR_ALT += LL / (65536.0# * 65536.0#)
                 ' Feet come from the unrounded metres, and both values are rounded afterwards.
                 ' AIR_ALT_FT can therefore differ from AIR_ALT * 3.28084 in the last place.
                 AIR_ALT_FT = AIR_ALT * 3.28084
                 AIR_ALT = Math.Round(AIR_ALT, 2)
                 AIR_ALT_FT = Math.Round(AIR_ALT_FT, 2)
-                LL = GetIntVal(ACoordMethod_Arry, ELDADEX_Aircraft_Offset, &H578)
+                LL = GetIntVal(ELDADEX_Aircraft_Arry, ELDADEX_Aircraft_Offset, &H578)
                 ' Attitude and heading use 2^32 for 360 degrees, so a raw 2^30 is 90 degrees.
                 AIR_PITCH = LL * 360 / (65536.0# * 65536.0#)
-                LL = GetIntVal(ACoordMethod_Arry, ELDADEX_Aircraft_Offset, &H57C)
+                LL = GetIntVal(ELDADEX_Aircraft_Arry, ELDADEX_Aircraft_Offset, &H57C)
                 AIR_BANK = LL * 360 / (65536.0# * 65536.0#)
-                LL = GetIntVal(ACoordMethod_Arry, ELDADEX_Aircraft_Offset, &H580)
+                LL = GetIntVal(ELDADEX_Aircraft_Arry, ELDADEX_Aircraft_Offset, &H580)
                 AIR_HEADING_TRUE = LL * 360 / (65536.0# * 65536.0#)
                 ' The result is not wrapped into 0 to 360: a true heading of 2 with a variation of
                 ' 5 gives -3.

@@ -69,10 +69,10 @@ Public Class ELDADEX_EFIS_MCP
     Sub Read()
         'FSUIPC protocol variables
         Dim dwResult As Integer
-        Dim InpArry(255) As Byte ' Read Array
-        Dim StartOffs As Integer
-        Dim OutpArry(255) As Byte ' Read Array
-        Dim ArrIdx2 As Integer
+        Dim EFISArry(255) As Byte ' Read Array
+        Dim EFISToken As Integer
+        Dim MCPArry(255) As Byte ' Read Array
+        Dim MCPToken As Integer
         ' The MCP block covers &HC4E to &HD4D and the EFIS block covers &H6200 to &H62FF. Every
         ' offset passed to GetVal below has to fall inside the block given with it.
         Dim MCPStart As Integer = &HC4E     'Common data
@@ -82,79 +82,79 @@ Public Class ELDADEX_EFIS_MCP
         'Ignore if sent from a FormLoad/Shown event offline
         If fs Is Nothing Then Exit Sub
         'Clean up structures befor re-populating
-        fs.FSUIPC_Read(MCPStart, 256, ArrIdx2, dwResult)
-        fs.FSUIPC_Read(EFISStart, 256, StartOffs, dwResult)
+        fs.FSUIPC_Read(MCPStart, 256, MCPToken, dwResult)
+        fs.FSUIPC_Read(EFISStart, 256, EFISToken, dwResult)
         fs.FSUIPC_Process(dwResult)
 
-        fs.FSUIPC_Get(ArrIdx2, 256, OutpArry)
-        fs.FSUIPC_Get(StartOffs, 256, InpArry)
+        fs.FSUIPC_Get(MCPToken, 256, MCPArry)
+        fs.FSUIPC_Get(EFISToken, 256, EFISArry)
         '--------------------------------------------
         'Copy output array values tp Peripheral class
         '---------------------------------------------
-        EFIS_STD_BTTN = GetVal(InpArry, EFISStart, &H6202, , &H1)
-        EFIS_FPV_BTTN = GetVal(InpArry, EFISStart, &H6203, , &H4)
-        EFIS_MTRS_BTTN = GetVal(InpArry, EFISStart, &H6203, , &H8)
+        EFIS_STD_BTTN = GetVal(EFISArry, EFISStart, &H6202, , &H1)
+        EFIS_FPV_BTTN = GetVal(EFISArry, EFISStart, &H6203, , &H4)
+        EFIS_MTRS_BTTN = GetVal(EFISArry, EFISStart, &H6203, , &H8)
         ' The raw byte goes straight into the enum, so a value outside 0 to 2 is kept as a number
         ' with no name.
-        EFIS_VOR1_SW = GetVal(InpArry, EFISStart, &H6205, 1)
-        EFIS_VOR2_SW = GetVal(InpArry, EFISStart, &H6206, 1)
-        EFIS_CTR_SW = GetVal(InpArry, EFISStart, &H6207, 1)
-        EFIS_CTR_BTTN = GetVal(InpArry, EFISStart, &H6208, , &H1)
-        EFIS_RNG_SW = GetVal(InpArry, EFISStart, &H6209, 1)
-        EFIS_TFC_BTTN = GetVal(InpArry, EFISStart, &H620A, , &H1)
-        EFIS_TERR_BTTN = GetVal(InpArry, EFISStart, &H620B, , &H1)
-        EFIS_POS_BTTN = GetVal(InpArry, EFISStart, &H620B, , &H2)
-        EFIS_DATA_BTTN = GetVal(InpArry, EFISStart, &H620B, , &H4)
-        EFIS_ARPT_BTTN = GetVal(InpArry, EFISStart, &H620B, , &H8)
-        EFIS_WPT_BTTN = GetVal(InpArry, EFISStart, &H620B, , &H10)
-        EFIS_STA_BTTN = GetVal(InpArry, EFISStart, &H620B, , &H20)
-        EFIS_WXR_BTTN = GetVal(InpArry, EFISStart, &H620B, , &H40)
+        EFIS_VOR1_SW = GetVal(EFISArry, EFISStart, &H6205, 1)
+        EFIS_VOR2_SW = GetVal(EFISArry, EFISStart, &H6206, 1)
+        EFIS_CTR_SW = GetVal(EFISArry, EFISStart, &H6207, 1)
+        EFIS_CTR_BTTN = GetVal(EFISArry, EFISStart, &H6208, , &H1)
+        EFIS_RNG_SW = GetVal(EFISArry, EFISStart, &H6209, 1)
+        EFIS_TFC_BTTN = GetVal(EFISArry, EFISStart, &H620A, , &H1)
+        EFIS_TERR_BTTN = GetVal(EFISArry, EFISStart, &H620B, , &H1)
+        EFIS_POS_BTTN = GetVal(EFISArry, EFISStart, &H620B, , &H2)
+        EFIS_DATA_BTTN = GetVal(EFISArry, EFISStart, &H620B, , &H4)
+        EFIS_ARPT_BTTN = GetVal(EFISArry, EFISStart, &H620B, , &H8)
+        EFIS_WPT_BTTN = GetVal(EFISArry, EFISStart, &H620B, , &H10)
+        EFIS_STA_BTTN = GetVal(EFISArry, EFISStart, &H620B, , &H20)
+        EFIS_WXR_BTTN = GetVal(EFISArry, EFISStart, &H620B, , &H40)
         '--------------------------------------------
         'MIP
         '---------------------------------------------
-        MCP_LIGHT_SW = GetVal(OutpArry, MCPStart, &HD0C, , &H20)
-        MCP_COURSE_DISP = GetVal(OutpArry, MCPStart, &HC4E, 2)
+        MCP_LIGHT_SW = GetVal(MCPArry, MCPStart, &HD0C, , &H20)
+        MCP_COURSE_DISP = GetVal(MCPArry, MCPStart, &HC4E, 2)
         ' A course of 360 is shown as 0, which keeps the display in the range 0 to 359.
         If MCP_COURSE_DISP = 360 Then MCP_COURSE_DISP = 0
-        MCP_AT_SW = GetVal(InpArry, EFISStart, &H621C, 1)
-        MCP_AP_CMD_A_BTTN = GetVal(InpArry, EFISStart, &H62BD, , &H1)
-        MCP_AP_CMD_B_BTTN = GetVal(InpArry, EFISStart, &H62BD, , &H2)
-        MCP_DISENGAGE_SW = GetVal(InpArry, EFISStart, &H62BD, 1, &H8)
-        MCP_FD_SW = GetVal(InpArry, EFISStart, &H62BD, , &H10)
-        MCP_AT_SW = GetVal(InpArry, EFISStart, &H62BD, , &H40)
-        MCP_N1_BTTN = GetVal(InpArry, EFISStart, &H62BD, , &H80)
-        MCP_SPD_BTTN = GetVal(InpArry, EFISStart, &H62BE, , &H1)
-        MCP_LVL_BTTN = GetVal(InpArry, EFISStart, &H62BE, , &H2)
-        MCP_VNAV_BTTN = GetVal(InpArry, EFISStart, &H62BE, , &H4)
-        MCP_LNAV_BTTN = GetVal(InpArry, EFISStart, &H62BE, , &H8)
-        MCP_VOR_LOC_BTTN = GetVal(InpArry, EFISStart, &H62BE, , &H10)
+        MCP_AT_SW = GetVal(EFISArry, EFISStart, &H621C, 1)
+        MCP_AP_CMD_A_BTTN = GetVal(EFISArry, EFISStart, &H62BD, , &H1)
+        MCP_AP_CMD_B_BTTN = GetVal(EFISArry, EFISStart, &H62BD, , &H2)
+        MCP_DISENGAGE_SW = GetVal(EFISArry, EFISStart, &H62BD, 1, &H8)
+        MCP_FD_SW = GetVal(EFISArry, EFISStart, &H62BD, , &H10)
+        MCP_AT_SW = GetVal(EFISArry, EFISStart, &H62BD, , &H40)
+        MCP_N1_BTTN = GetVal(EFISArry, EFISStart, &H62BD, , &H80)
+        MCP_SPD_BTTN = GetVal(EFISArry, EFISStart, &H62BE, , &H1)
+        MCP_LVL_BTTN = GetVal(EFISArry, EFISStart, &H62BE, , &H2)
+        MCP_VNAV_BTTN = GetVal(EFISArry, EFISStart, &H62BE, , &H4)
+        MCP_LNAV_BTTN = GetVal(EFISArry, EFISStart, &H62BE, , &H8)
+        MCP_VOR_LOC_BTTN = GetVal(EFISArry, EFISStart, &H62BE, , &H10)
 
-        MCP_APP_BTTN = GetVal(InpArry, EFISStart, &H62BE, , &H20)
-        MCP_HDG_BTTN = GetVal(InpArry, EFISStart, &H62BE, , &H40)
-        MCP_ALT_BTTN = GetVal(InpArry, EFISStart, &H62BE, , &H80)
-        MCP_VS_BTTN = GetVal(InpArry, EFISStart, &H62BF, , &H1)
-        MCP_CWS_A_BTTN = GetVal(InpArry, EFISStart, &H62BF, , &H2)
-        MCP_CWS_B_BTTN = GetVal(InpArry, EFISStart, &H62BF, , &H4)
-        MCP_CO_BTTN = GetVal(InpArry, EFISStart, &H621F, 1)
-        MCP_SPD_DISP = GetVal(InpArry, EFISStart, &H6220, 2)
-        MCP_HDG_DISP = GetVal(InpArry, EFISStart, &H622C, 2)
+        MCP_APP_BTTN = GetVal(EFISArry, EFISStart, &H62BE, , &H20)
+        MCP_HDG_BTTN = GetVal(EFISArry, EFISStart, &H62BE, , &H40)
+        MCP_ALT_BTTN = GetVal(EFISArry, EFISStart, &H62BE, , &H80)
+        MCP_VS_BTTN = GetVal(EFISArry, EFISStart, &H62BF, , &H1)
+        MCP_CWS_A_BTTN = GetVal(EFISArry, EFISStart, &H62BF, , &H2)
+        MCP_CWS_B_BTTN = GetVal(EFISArry, EFISStart, &H62BF, , &H4)
+        MCP_CO_BTTN = GetVal(EFISArry, EFISStart, &H621F, 1)
+        MCP_SPD_DISP = GetVal(EFISArry, EFISStart, &H6220, 2)
+        MCP_HDG_DISP = GetVal(EFISArry, EFISStart, &H622C, 2)
         ' A heading of 360 is shown as 0, the same as the course display.
         If MCP_HDG_DISP = 360 Then MCP_HDG_DISP = 0
-        MCP_ALT_DISP = GetVal(InpArry, EFISStart, &H622E, 2)
+        MCP_ALT_DISP = GetVal(EFISArry, EFISStart, &H622E, 2)
         ' V/S is a 16-bit two's-complement value, so descents come back negative.
-        MCP_VS_DISP = GetVal(InpArry, EFISStart, &H6230, 2, , True)
+        MCP_VS_DISP = GetVal(EFISArry, EFISStart, &H6230, 2, , True)
         '-----------------------------------
         'Led Status. Override value to bogus number if corresponding LED is off
         '-----------------------------------
 
-        If GetVal(InpArry, EFISStart, &H62C0, 1, &H1) = 0 Then MCP_COURSE_DISP = -31000
-        If GetVal(InpArry, EFISStart, &H62C0, 1, &H2) = 0 Then MCP_SPD_DISP = -31000
-        If GetVal(InpArry, EFISStart, &H62C0, 1, &H4) = 0 Then MCP_HDG_DISP = -31000
-        If GetVal(InpArry, EFISStart, &H62C0, 1, &H8) = 0 Then MCP_VS_DISP = -31000
-        If GetVal(InpArry, EFISStart, &H62C0, 1, &H10) = 0 Then MCP_ALT_DISP = -31000
+        If GetVal(EFISArry, EFISStart, &H62C0, 1, &H1) = 0 Then MCP_COURSE_DISP = -31000
+        If GetVal(EFISArry, EFISStart, &H62C0, 1, &H2) = 0 Then MCP_SPD_DISP = -31000
+        If GetVal(EFISArry, EFISStart, &H62C0, 1, &H4) = 0 Then MCP_HDG_DISP = -31000
+        If GetVal(EFISArry, EFISStart, &H62C0, 1, &H8) = 0 Then MCP_VS_DISP = -31000
+        If GetVal(EFISArry, EFISStart, &H62C0, 1, &H10) = 0 Then MCP_ALT_DISP = -31000
 
-        MIP_SPD_REF_SW = GetVal(InpArry, EFISStart, &H6256, 1)
-        MIP_N1_SW = GetVal(InpArry, EFISStart, &H620C, 1)
+        MIP_SPD_REF_SW = GetVal(EFISArry, EFISStart, &H6256, 1)
+        MIP_N1_SW = GetVal(EFISArry, EFISStart, &H620C, 1)
 
     End Sub
 
