@@ -112,7 +112,7 @@ Public Class WndPanelELDADEXPanel
     Dim lastMouseBttn As MouseButtons
 
     Private Sub pic_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pic.Click
-        Dim FSUIPC_Offset As Integer
+        Dim Cmd As Integer
         Dim Attr As Reflection.FieldInfo
         Dim FSUIPC_Address As Long
         Dim WAt As AttrType
@@ -121,53 +121,50 @@ Public Class WndPanelELDADEXPanel
         If VCs Is Nothing Then Exit Sub
 
         For I As Integer = 0 To VCs.Length - 1
-            ClickAction = VCs(I).GetClickAction(DataPrefix, lastMouseX, lastMouseY, lastMouseBttn, FSUIPC_Offset, FSUIPC_Address)
+            ClickAction = VCs(I).GetClickAction(DataPrefix, lastMouseX, lastMouseY, lastMouseBttn, Cmd, FSUIPC_Address)
 
-            ' A zero offset means the control has nothing to do at this point.
-            If ClickAction <> MouseClickActionType.None And FSUIPC_Offset <> 0 Then
-                ' With no address, the offset is an index into CmdList rather than a value to
-                ' write.
+            ' A zero Cmd means the control has nothing to do at this point.
+            If ClickAction <> MouseClickActionType.None And Cmd <> 0 Then
+                ' With no address, Cmd is an index into CmdList rather than a value to write.
                 If FSUIPC_Address = 0 Then              'this is a KBD command
 
-                    Dim cmd As Integer = FSUIPC_Offset
                     ' An entry with Cmd 0 sends nothing, but the loop still ends, so no later
                     ' control handles this click.
-                    If CmdList(cmd).Cmd <> 0 Then
-                        Dim shift, ctrl, alt As Object
+                    If CmdList(Cmd).Cmd <> 0 Then
+                        Dim shift, ctrl, alt As Boolean
                         ' Modifier bits are 4 for Shift, 2 for Ctrl and 1 for the third key. The
                         ' modifiers are pressed before the key and released after it.
-                        shift = (CmdList(cmd).Modifier And 4) > 0
-                        ctrl = (CmdList(cmd).Modifier And 2) > 0
-                        alt = (CmdList(cmd).Modifier And 1) > 0
+                        shift = (CmdList(Cmd).Modifier And 4) > 0
+                        ctrl = (CmdList(Cmd).Modifier And 2) > 0
+                        alt = (CmdList(Cmd).Modifier And 1) > 0
 
-                        If shift Then PM.SendKey(CByte(16), True)
-                        If ctrl Then PM.SendKey(CByte(17), True)
-                        If alt Then PM.SendKey(CByte(9), True)
+                        If shift Then PM.SendKey(16, True)
+                        If ctrl Then PM.SendKey(17, True)
+                        If alt Then PM.SendKey(9, True)
 
-                        PM.SendKey(CByte(CmdList(cmd).KeyCode), True)
-                        PM.SendKey(CByte(CmdList(cmd).KeyCode), False)
+                        PM.SendKey(CmdList(Cmd).KeyCode, True)
+                        PM.SendKey(CmdList(Cmd).KeyCode, False)
 
-                        If shift Then PM.SendKey(CByte(16), False)
-                        If ctrl Then PM.SendKey(CByte(17), False)
-                        If alt Then PM.SendKey(CByte(9), False)
+                        If shift Then PM.SendKey(16, False)
+                        If ctrl Then PM.SendKey(17, False)
+                        If alt Then PM.SendKey(9, False)
 
 
-                        RaiseEvent Notify(Me, enumNotifyType.Notify_Status, Now.ToString & " Key Command Sent: #" & CStr(CmdList(cmd).Cmd) & " - " & CmdList(cmd).Name)
+                        RaiseEvent Notify(Me, enumNotifyType.Notify_Status, Now.ToString & " Key Command Sent: #" & CStr(CmdList(Cmd).Cmd) & " - " & CmdList(Cmd).Name)
                     End If
 
                     Exit For
                 End If
 
-                ' From here on the offset is the step to add or the value to write, not a memory
-                ' offset.
-                If FSUIPC_Offset <> 0 Then
+                ' From here on Cmd is the step to add or the value to write.
+                If Cmd <> 0 Then
                     Attr = VCs(I).WriteAttribute            'For BCD
                     WAt = VCs(I).WriteType
                     If ClickAction = MouseClickActionType.Minus Or ClickAction = MouseClickActionType.Plus Then
                         If Attr IsNot Nothing Then
                             If lastMouseBttn = MouseButtons.Right Then
                                 ' The right button multiplies the step by RightButtonMulti.
-                                FSUIPC_Offset *= VCs(I).RightButtonMulti
+                                Cmd *= VCs(I).RightButtonMulti
                             End If
 
                             Dim sBCD As String
@@ -206,14 +203,14 @@ Public Class WndPanelELDADEXPanel
 
                                         If (sBCD.EndsWith("2") Or sBCD.EndsWith("7")) And lastMouseBttn = MouseButtons.Left Then InVal += 5
 
-                                        InVal += FSUIPC_Offset
+                                        InVal += Cmd
 
                                         If (sBCD.EndsWith("0") Or sBCD.EndsWith("5")) And lastMouseBttn = MouseButtons.Left Then InVal -= 5
 
                                         InVal = CInt(InVal / 10)
 
                                     Else
-                                        InVal += FSUIPC_Offset
+                                        InVal += Cmd
                                     End If
 
                                     ' Four digits, right-aligned: 805 is written as 0805, and a
@@ -251,8 +248,8 @@ Public Class WndPanelELDADEXPanel
                                     Dim b1 As Byte = CByte(Attr.GetValue(Me.ELDADEX))
 
                                     ' A sum outside 0 to 255 writes nothing.
-                                    If b1 + FSUIPC_Offset < 0 Or b1 + FSUIPC_Offset > 255 Then Exit Select
-                                    b1 = CByte(b1 + FSUIPC_Offset)
+                                    If b1 + Cmd < 0 Or b1 + Cmd > 255 Then Exit Select
+                                    b1 = CByte(b1 + Cmd)
 
                                     Dim BCD(0) As Byte : BCD(0) = b1
 
@@ -265,9 +262,9 @@ Public Class WndPanelELDADEXPanel
                     If ClickAction = MouseClickActionType.Click Then
                         Dim val(0) As Byte
                         ' A click writes the step itself, so it must fit in one byte.
-                        val(0) = CByte(FSUIPC_Offset)
+                        val(0) = CByte(Cmd)
                         ELDADEX.WriteVal(val, CInt(FSUIPC_Address))
-                        RaiseEvent Notify(Me, enumNotifyType.Notify_Status, Now.ToString & " FSUIPC Command Sent: 0x" & Hex(FSUIPC_Address) & " - " & CStr(FSUIPC_Offset) & "(" & VCs(I).Name & ")")
+                        RaiseEvent Notify(Me, enumNotifyType.Notify_Status, Now.ToString & " FSUIPC Command Sent: 0x" & Hex(FSUIPC_Address) & " - " & CStr(Cmd) & "(" & VCs(I).Name & ")")
                     End If
                 End If
 
