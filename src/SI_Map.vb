@@ -10,7 +10,6 @@ Public Class SI_Map
 
     Private Polys() As Poly
     Private FIRs() As Poly
-    Private FIRPen As Pen
     Private PxScale As Double = 60
     Private Density As Byte = 10
     Private Pnl As Panel
@@ -190,18 +189,18 @@ Public Class SI_Map
 
     Public Sub Draw(Optional ByVal ClearBefore As Boolean = True)
         If Pnl Is Nothing Then Exit Sub
-        Dim DrawPanel As Graphics = Pnl.CreateGraphics
+        Dim Canvas As Graphics = Pnl.CreateGraphics
         ' The order is water, then coastlines, then regions, then the track, so later layers cover
         ' earlier ones.
-        If ClearBefore Then DrawPanel.Clear(AppSettings.MAP_Water_Color)
+        If ClearBefore Then Canvas.Clear(AppSettings.MAP_Water_Color)
         If Polys IsNot Nothing Then
             Using CoastPen As New Pen(AppSettings.MAP_CoastLine_Color)
-                DrawPolys(Polys, DrawPanel, CoastPen)
+                DrawPolys(Polys, Canvas, CoastPen)
             End Using
         End If
         If FIRs IsNot Nothing Then
             Using BoundaryPen As New Pen(AppSettings.MAP_FIR_Color)
-                DrawPolys(FIRs, DrawPanel, BoundaryPen)
+                DrawPolys(FIRs, Canvas, BoundaryPen)
             End Using
         End If
         If AppSettings.TRK_Enabled And TRK IsNot Nothing Then
@@ -218,13 +217,13 @@ Public Class SI_Map
                     LinePts(I).Y = Y + ((Y_Ref - TRK(I).Y) / PxScale)
                 Next
                 Using TRKPen As New Pen(AppSettings.MAP_TRK_Color)
-                    DrawPanel.DrawLines(TRKPen, LinePts)
+                    Canvas.DrawLines(TRKPen, LinePts)
                     ' A 2x2 circle marks the newest track point.
-                    DrawPanel.DrawEllipse(TRKPen, LinePts(LinePts.Length - 1).X - 1, LinePts(LinePts.Length - 1).Y - 1, 2, 2)
+                    Canvas.DrawEllipse(TRKPen, LinePts(LinePts.Length - 1).X - 1, LinePts(LinePts.Length - 1).Y - 1, 2, 2)
                 End Using
             End If
         End If
-        DrawPanel.Dispose()
+        Canvas.Dispose()
     End Sub
 
     ''' <summary>
@@ -252,24 +251,24 @@ Public Class SI_Map
     Private Sub DrawPolys(ByRef dPolys() As Poly, ByVal g As Graphics, ByVal LinePen As Pen, Optional ByVal LineStyle As DashStyle = Drawing.Drawing2D.DashStyle.Solid)
         If Pnl Is Nothing Then Exit Sub
         If dPolys Is Nothing Then Exit Sub
-        Dim Brde As Brush
+        Dim FillBrush As Brush
         Dim PD As Byte
         Dim CenterX, CenterY As Integer
-        Dim nX, nY, xX, xY As Single
+        Dim ViewMinX, ViewMinY, ViewMaxX, ViewMaxY As Single
         'Get Canvas size
         CenterX = Pnl.Width / 2
         CenterY = Pnl.Height / 2
         PD = Density
         'Calculate Canvas size's Coordinates
-        xX = X_Ref - (CenterX * PxScale)
-        nX = X_Ref + (CenterX * PxScale)
-        xY = Y_Ref - (CenterY * PxScale)
-        nY = Y_Ref + (CenterY * PxScale)
+        ViewMinX = X_Ref - (CenterX * PxScale)
+        ViewMaxX = X_Ref + (CenterX * PxScale)
+        ViewMinY = Y_Ref - (CenterY * PxScale)
+        ViewMaxY = Y_Ref + (CenterY * PxScale)
         For P = 0 To dPolys.Length - 1
             With dPolys(P)
                 If .IgnoreDensity Then PD = 1 Else PD = Density
                 ' Polygons whose bounding box lies wholly outside the view are skipped.
-                If Not ((.MaxX < xX) Or (.MinX > nX) Or (.MaxY < xY) Or (.MinY > nY)) Then
+                If Not ((.MaxX < ViewMinX) Or (.MinX > ViewMaxX) Or (.MaxY < ViewMinY) Or (.MinY > ViewMaxY)) Then
                     'If the polygon is visible
                     If (.Pts.Length > Density * 2) Or .IgnoreDensity Then
                         'Only draw if not too small
@@ -282,15 +281,15 @@ Public Class SI_Map
                         FilledPts(FilledPts.Length - 1).Y = CenterY + ((Y_Ref - .Pts(.Pts.Length - 1).Y) / PxScale)
                         Select Case .PolyType
                             Case 1 'Ground
-                                Brde = New SolidBrush(AppSettings.MAP_Ground_Color)
+                                FillBrush = New SolidBrush(AppSettings.MAP_Ground_Color)
                             Case 2 'Water
-                                Brde = New SolidBrush(AppSettings.MAP_Water_Color)
+                                FillBrush = New SolidBrush(AppSettings.MAP_Water_Color)
                             Case Else 'Error Color
-                                Brde = Brushes.Red
+                                FillBrush = Brushes.Red
                         End Select
                         ' The fill comes first so the outline is drawn over it.
-                        If .PolyType <> 0 Then g.FillPolygon(Brde, FilledPts)
-                        If .PolyType = 1 Or .PolyType = 2 Then Brde.Dispose()
+                        If .PolyType <> 0 Then g.FillPolygon(FillBrush, FilledPts)
+                        If .PolyType = 1 Or .PolyType = 2 Then FillBrush.Dispose()
                         ' This changes the caller's pen.
                         LinePen.DashStyle = LineStyle
                         g.DrawPolygon(LinePen, FilledPts)

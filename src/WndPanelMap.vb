@@ -20,15 +20,15 @@ Public Class WndPanelMap
     End Property
 
     Private Sub ReadMap()
-        Dim ASP_temp As String = AppSettings.SI_Dir
-        If ASP_temp Is Nothing Or ASP_temp = "" Then
+        Dim SiteInfoDir As String = AppSettings.SI_Dir
+        If SiteInfoDir Is Nothing Or SiteInfoDir = "" Then
             Exit Sub
         End If
         ' File paths are joined by plain concatenation and need the trailing separator.
-        If Not ASP_temp.EndsWith("\") Then ASP_temp &= "\"
+        If Not SiteInfoDir.EndsWith("\") Then SiteInfoDir &= "\"
 
-        Map.ReadMap(ASP_temp & "worldmap.dat")
-        Map.ReadFIRs(ASP_temp & "fir.dat")
+        Map.ReadMap(SiteInfoDir & "worldmap.dat")
+        Map.ReadFIRs(SiteInfoDir & "fir.dat")
     End Sub
 
     Private Sub Draw(ByRef Pnl As System.Windows.Forms.Panel)
@@ -63,7 +63,7 @@ Public Class WndPanelMap
         Draw(sender)
     End Sub
 
-    Private Sub NumericUpDown1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ud_Scale.ValueChanged
+    Private Sub ud_Scale_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ud_Scale.ValueChanged
         If ud_Scale.Text = "0" Then Exit Sub
         ' The box value is divided by 100, so the default 6000 gives 60 units per pixel.
         Map.PixelScale = ud_Scale.Value / 100
