@@ -523,7 +523,7 @@ Public Class AppSettings
 						Case "BOOLEAN"
 							'Convert boolean value to string
 							Dim objValueBool As Boolean = pi.GetValue(Me, Nothing)
-							Dim converter As New System.Drawing.ColorConverter
+							Dim converter As New System.ComponentModel.BooleanConverter
 							rkey.SetValue(pi.Name, converter.ConvertToString(objValueBool))
 						Case "COLOR"
 							'Convert color value to string
@@ -596,28 +596,28 @@ Public Class AppSettings
 				Select Case propType.Name.ToUpper
 					Case "BOOLEAN"
 						'Load boolean value
-						Dim fontConv As New System.ComponentModel.BooleanConverter
+						Dim converter As New System.ComponentModel.BooleanConverter
 						objValue = rkey.GetValue(pi.Name, Nothing)
-						If Not objValue Is Nothing Then pi.SetValue(Me, CBool(fontConv.ConvertFromString(objValue)), Nothing)
+						If Not objValue Is Nothing Then pi.SetValue(Me, CBool(converter.ConvertFromString(objValue)), Nothing)
 					Case "COLOR"
 						'Load color value
-						Dim fontConv As New System.Drawing.ColorConverter
+						Dim converter As New System.Drawing.ColorConverter
 						objValue = rkey.GetValue(pi.Name, Nothing)
 
 						'Is something found in registry?
 						If Not objValue Is Nothing Then
 							'SOmething was found, set property to this value
-							pi.SetValue(Me, CType(fontConv.ConvertFromString(objValue), System.Drawing.Color), Nothing)
+							pi.SetValue(Me, CType(converter.ConvertFromString(objValue), System.Drawing.Color), Nothing)
 						End If
 					Case "BYTE"
 						'Load byte value
-						Dim fontConv As New System.ComponentModel.ByteConverter
+						Dim converter As New System.ComponentModel.ByteConverter
 						objValue = rkey.GetValue(pi.Name, Nothing)
 
 						'Is something found in registry?
 						If Not objValue Is Nothing Then
 							'Something was found, convert data and set property to this value
-							pi.SetValue(Me, CByte(fontConv.ConvertFromString(objValue)), Nothing)
+							pi.SetValue(Me, CByte(converter.ConvertFromString(objValue)), Nothing)
 						End If
 
 					Case "FONT"
