@@ -91,21 +91,21 @@ Public Class Form1
         Dim fii() As Reflection.FieldInfo
         Dim lType As System.Type
         Dim i As Integer
-        Dim fvalu As String
-        Dim dummy As Object
-        Dim pmdgp As ELDADEX_Data_Prefix
+        Dim FieldText As String
+        Dim FieldValue As Object
+        Dim PF As ELDADEX_Data_Prefix
         fii = PM.GetType.GetFields
-        fvalu = ""
+        FieldText = ""
 
         'Initialize prefix images
         Dim strPrefix As String
-        For Each pmdgp In Prefixes.Values
-            If Not pmdgp.VisualPanel Is Nothing Then
+        For Each PF In Prefixes.Values
+            If Not PF.VisualPanel Is Nothing Then
                 'Initialize image variables
-                pmdgp.Img = pmdgp.BackImg.Clone
+                PF.Img = PF.BackImg.Clone
                 ' Every tick draws on a fresh clone of the untouched background. Drawing on the
                 ' previous image would leave stale LEDs and bitmaps behind.
-                pmdgp.Graph = Graphics.FromImage(pmdgp.Img)
+                PF.Graph = Graphics.FromImage(PF.Img)
             End If
         Next
 
@@ -123,26 +123,26 @@ Public Class Form1
                 ' Fields whose prefix has no entry in Prefixes are neither shown nor sent to the
                 ' COM module.
                 If Prefixes.ContainsKey(strPrefix) Then
-                    pmdgp = Prefixes.Item(strPrefix)
+                    PF = Prefixes.Item(strPrefix)
                     lType = fi.FieldType
-                    dummy = fi.GetValue(PM)
+                    FieldValue = fi.GetValue(PM)
                     If lType.IsEnum Then
                         ' Enum fields are displayed by member name, not by number.
-                        fvalu = [Enum].GetName(lType, dummy)
+                        FieldText = [Enum].GetName(lType, FieldValue)
                     Else
-                        fvalu = CStr(dummy)
+                        FieldText = CStr(FieldValue)
                     End If
                     'Show data
-                    If Not pmdgp.DataPanel Is Nothing Then
+                    If Not PF.DataPanel Is Nothing Then
                         'Adds data change to data display
-                        If pmdgp.DataPanel.Visible And pmdgp.DataPanel.UpDown = WndPanel.enumUpDn.Down Then
-                            pmdgp.DataPanel.AddItem(fi.Name, fvalu, "")
+                        If PF.DataPanel.Visible And PF.DataPanel.UpDown = WndPanel.enumUpDn.Down Then
+                            PF.DataPanel.AddItem(fi.Name, FieldText, "")
                         End If
                     End If
 
                     'Show change in picture
-                    If Not pmdgp.VisualPanel Is Nothing Then
-                        If pmdgp.VisualPanel.Visible And pmdgp.VisualPanel.UpDown Then
+                    If Not PF.VisualPanel Is Nothing Then
+                        If PF.VisualPanel.Visible And PF.VisualPanel.UpDown Then
                             Dim ld As LedDisp
                             Dim a As Attribute
                             Dim lb As AltBitmap
@@ -157,9 +157,9 @@ Public Class Form1
                                 'Read data and draw LED
                                 If StrComp(lType.Name.ToLower, "string") = 0 Then
                                     'Draw right away, no rotation
-                                    ld.Draw(pmdgp.Graph, CStr(dummy))
+                                    ld.Draw(PF.Graph, CStr(FieldValue))
                                 Else
-                                    ld.Draw(pmdgp.Graph, dummy)
+                                    ld.Draw(PF.Graph, FieldValue)
                                 End If
                             End If
 
@@ -169,8 +169,8 @@ Public Class Form1
 
                                 lb = a
                                 'if attribute bitmap value matches consider for draw
-                                If lb.Value = CInt(dummy) Then
-                                    lb.Draw(pmdgp.Graph, CInt(dummy))
+                                If lb.Value = CInt(FieldValue) Then
+                                    lb.Draw(PF.Graph, CInt(FieldValue))
                                 End If
                             Next
 
@@ -181,7 +181,7 @@ Public Class Form1
                                 lfc = a
                                 'draw only controls without a second bar
                                 If StrComp(lfc.SecondBarProperty, "") = 0 Then
-                                    lfc.Draw(pmdgp.Graph, CInt(dummy), Integer.MinValue)
+                                    lfc.Draw(PF.Graph, CInt(FieldValue), Integer.MinValue)
                                 Else
                                 End If
                             Next
@@ -204,7 +204,7 @@ Public Class Form1
                             ' Each COM_Display attribute stores the value and writes it at once.
                             ' Every write waits for the module, so each tick pauses once per
                             ' attribute.
-                            COM_Set_Display(cd.Pos, CDbl(dummy))
+                            COM_Set_Display(cd.Pos, CDbl(FieldValue))
                             COM_Write_Display(cd.Pos, cd.Len, True)
                         Next
                     End If
@@ -214,14 +214,14 @@ Public Class Form1
         Next
 
         'Refresh images
-        For Each pmdgp In Prefixes.Values
-            If Not pmdgp.VisualPanel Is Nothing Then
+        For Each PF In Prefixes.Values
+            If Not PF.VisualPanel Is Nothing Then
                 ' The drawn image replaces the panel picture, which is released together with this
                 ' tick's Graphics. BackImg stays the clean template for the next tick.
-                Dim OldImg As Image = pmdgp.VisualPanel.PanelImage
-                pmdgp.VisualPanel.PanelImage = pmdgp.Img
+                Dim OldImg As Image = PF.VisualPanel.PanelImage
+                PF.VisualPanel.PanelImage = PF.Img
                 If OldImg IsNot Nothing Then OldImg.Dispose()
-                pmdgp.Graph.Dispose()
+                PF.Graph.Dispose()
             End If
         Next
 
@@ -621,7 +621,7 @@ Public Class Form1
     Private Sub sbar_DrawItem(sender As Object, sbdevent As System.Windows.Forms.StatusBarDrawItemEventArgs) Handles sbar.DrawItem
         Dim g As Graphics
         g = sbdevent.Graphics
-        Dim Alt_Frz As Byte
+        Dim Alt_Conn As Byte
         Dim Alt_Rd As Byte
         Dim Alt_Trk As Byte
 
@@ -631,9 +631,9 @@ Public Class Form1
             Alt_Rd = 0
         End If
         If PM.isConnected Then
-            Alt_Frz = 3
+            Alt_Conn = 3
         Else
-            Alt_Frz = 2
+            Alt_Conn = 2
         End If
         If AppSettings.TRK_Enabled And TimerRead.Enabled Then
             Alt_Trk = 4
@@ -642,7 +642,7 @@ Public Class Form1
         End If
         ' Icon indices: 2 and 3 mean disconnected and connected, 0 and 1 mean reading off and on,
         ' 5 and 4 mean tracking off and on. The 16-pixel icons are placed 17 pixels apart.
-        g.DrawImage(icons_Connected.Images(Alt_Frz), sbdevent.Bounds.X, sbdevent.Bounds.Y + 1)
+        g.DrawImage(icons_Connected.Images(Alt_Conn), sbdevent.Bounds.X, sbdevent.Bounds.Y + 1)
         g.DrawImage(icons_Connected.Images(Alt_Rd), sbdevent.Bounds.X + 17, sbdevent.Bounds.Y + 1)
         g.DrawImage(icons_Connected.Images(Alt_Trk), sbdevent.Bounds.X + 34, sbdevent.Bounds.Y + 1)
         g = Nothing
