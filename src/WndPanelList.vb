@@ -7,7 +7,7 @@ Public Class WndPanelList
 
 #Region "Public Methods"
 
-    Private Sub evthandler(ByRef Pnl As WndPanel)
+    Private Sub Panel_onShowHide(ByRef Pnl As WndPanel)
         ' The list is sorted by caption, so positions are found by IndexOf rather than collection
         ' order.
         Dim P As WndPanel = lb_Panels.Items.Item(lb_Panels.Items.IndexOf(Pnl))
@@ -29,7 +29,7 @@ Public Class WndPanelList
             ' The panel's Name is the collection key, so a duplicate name throws here, before the
             ' handler is attached, and the function returns -1.
             Panels.Add(Pnl, Pnl.Name)
-            AddHandler Pnl.onShowHide, AddressOf evthandler
+            AddHandler Pnl.onShowHide, AddressOf Panel_onShowHide
             UpdateList()
             AddPanel = 0 'Success
         Catch ex As Exception
@@ -43,7 +43,7 @@ Public Class WndPanelList
         If Panels Is Nothing Then Exit Function
         If Pnl Is Nothing Then Exit Function
         Try
-            RemoveHandler Pnl.onShowHide, AddressOf evthandler
+            RemoveHandler Pnl.onShowHide, AddressOf Panel_onShowHide
             Panels.Remove(Pnl.Name)
             UpdateList()
             RemovePanel = 0 'Success
@@ -62,7 +62,7 @@ Public Class WndPanelList
             ' VB Collection indexes start at 1; taking item 1 each pass empties it front to back.
             Pnl = Panels.Item(1)
             Try
-                RemoveHandler Pnl.onShowHide, AddressOf evthandler
+                RemoveHandler Pnl.onShowHide, AddressOf Panel_onShowHide
                 Panels.Remove(1)
             Catch ex As Exception
                 MsgBox("Cannot remove panel " & Pnl.Name & " (" & Pnl.Caption & ")" & " from list." & vbNewLine & ex.Message, MsgBoxStyle.Critical, "Error")
@@ -107,7 +107,7 @@ Public Class WndPanelList
 
 #Region "Events"
 
-    Dim bypasCheckEvent As Boolean = False
+    Dim bypassCheckEvent As Boolean = False
 
     Private Sub lb_Panels_ItemCheck(ByVal sender As Object, _
     ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles lb_Panels.ItemCheck
@@ -115,17 +115,17 @@ Public Class WndPanelList
         ' needs showing or hiding.
         If e.NewValue = e.CurrentValue Then Exit Sub
 
-        If bypasCheckEvent Then Exit Sub
+        If bypassCheckEvent Then Exit Sub
 
-        ' If ShowMe or HideMe raises onShowHide, evthandler sets this item's check state again and
-        ' re-enters here; the flag makes that nested call return at once.
-        bypasCheckEvent = True
+        ' If ShowMe or HideMe raises onShowHide, Panel_onShowHide sets this item's check state again
+        ' and re-enters here; the flag makes that nested call return at once.
+        bypassCheckEvent = True
 
         Dim P As WndPanel = lb_Panels.Items.Item(e.Index)
         If e.NewValue = CheckState.Checked Then P.ShowMe()
         If e.NewValue = CheckState.Unchecked Then P.HideMe()
 
-        bypasCheckEvent = False
+        bypassCheckEvent = False
 
     End Sub
 
