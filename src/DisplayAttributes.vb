@@ -257,20 +257,19 @@ Public Class AltBitmap : Inherits Attribute
 
     Public ReadOnly Property Value As Integer
         Get
-            Return CInt(mVal)
+            Return mVal
         End Get
     End Property
     Public Function Draw(ByVal Canvas As Graphics, ByVal Value As Integer) As Object
-        ' The value is stored as a string and converted here; the image is drawn only on an exact
-        ' match.
-        If Value = CDbl(mVal) And Not mImg Is Nothing Then
+        ' The image is drawn only on an exact match.
+        If Value = mVal And Not mImg Is Nothing Then
             Canvas.DrawImage(mImg, CSng(mImgX), CSng(mImgY), CSng(mImg.Width), CSng(mImg.Height))
         End If
         Return Nothing
     End Function
 
 #Region "Members"
-    Private mVal As String
+    Private mVal As Integer
     Private mImgFile As String
     Private mImg As Image
     Private mImgX As Int64
@@ -305,7 +304,7 @@ Public Class LedDisp : Inherits Attribute
         Dim newFont As Font = New Font(FontFamily.GenericSansSerif, 3, FontStyle.Bold)
         Dim newBrush As New SolidBrush(mColor)
         ' Longer text keeps only its leftmost Length characters.
-        If Value.Length > CDbl(mLen) Then Value = Left(Value, CInt(mLen))
+        If Value.Length > mLen Then Value = Left(Value, mLen)
         Canvas.DrawString(Value, newFont, newBrush, CSng(mImgX), CSng(mImgY))
         newFont.Dispose() : newBrush.Dispose()
         Return Nothing
@@ -326,7 +325,7 @@ Public Class LedDisp : Inherits Attribute
         Dim curOut As String = CStr(Value)
         ' Padding counts digits only; the sign goes in front. With Length 3, -7 draws "-007", and
         ' 1234 stays "1234" because numbers are never cut.
-        While curOut.Length < CDbl(mLen)
+        While curOut.Length < mLen
             curOut = "0" & curOut
         End While
         Dim newFont As Font = New Font(FontFamily.GenericSansSerif, 3, FontStyle.Bold)
@@ -337,7 +336,7 @@ Public Class LedDisp : Inherits Attribute
     End Function
 
 #Region "Members"
-    Private mLen As String
+    Private mLen As Byte
     Private mImgX As Int64
     Private mImgY As Int64
     Private mSigned As Boolean
@@ -421,8 +420,6 @@ Public Class FltCtrls : Inherits Attribute
         Max = BarMax
         Width = BarWidth
         Height = BarHeight
-        Min = BarMin
-        Max = BarMax
         Bar1_Color = Color.FromName(BarColor)
         Invert = isInvert
     End Sub
