@@ -7,7 +7,7 @@ Imports System.Environment
 
 Public Class MetarDecoder
 
-    Private Shared LangDir As StringDictionary
+    Private Shared LangDict As StringDictionary
     Private Shared _
         mLang As String = "EN"
 
@@ -1750,13 +1750,13 @@ Public Class MetarDecoder
             mLang = Value
             ' This is cleared first. With no file, Trans returns the keys unchanged, and those
             ' keys are the English texts.
-            LangDir = Nothing
+            LangDict = Nothing
             ' The file is Lang<code>.txt in the current working directory, read as code page 1250,
             ' with one "key~text" per line.
             Dim LangFile As String = CurrentDirectory & "\Lang" & mLang & ".txt"
             If File.Exists(LangFile) Then
                 ' StringDictionary stores keys in lower case, so lookups ignore case.
-                LangDir = New StringDictionary
+                LangDict = New StringDictionary
                 Dim LI As New StreamReader(LangFile, Encoding.GetEncoding(1250))
                 Dim s As String = LI.ReadLine
                 Do While Not s Is Nothing
@@ -1764,7 +1764,7 @@ Public Class MetarDecoder
                     ' A line without "~" or a repeated key throws inside Add or the index. That
                     ' line is skipped, so the first entry for a key wins.
                     Try
-                        LangDir.Add(LL(0), LL(1))
+                        LangDict.Add(LL(0), LL(1))
                     Catch ex As Exception
 
                     End Try
@@ -1976,9 +1976,9 @@ Public Class MetarDecoder
     ''' </summary>
     Friend Shared Function Trans(ByVal s As String) As String
         Dim ret As String = s
-        If Not LangDir Is Nothing Then
-            If LangDir.ContainsKey(s) Then
-                ret = LangDir.Item(s)
+        If Not LangDict Is Nothing Then
+            If LangDict.ContainsKey(s) Then
+                ret = LangDict.Item(s)
             End If
         End If
         Return ret

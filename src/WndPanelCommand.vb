@@ -96,7 +96,7 @@ Partial Public Class WndPanelCommand
         Dim args() As String
         Dim cmd As String
         Dim i As Integer
-        Dim Cmdz As ConsoleCommands
+        Dim ConsoleCmd As ConsoleCommands
         Dim aParams(50) As String 'All parameters (up to 50)
 
         If Command = "" Then
@@ -122,9 +122,9 @@ Partial Public Class WndPanelCommand
         ' IsDefined with a string only matches member names exactly and case-sensitively. That is
         ' why the input is upper-cased, and it stops Parse from taking numeric input such as "3"
         ' as a command.
-        If [Enum].IsDefined(Cmdz.GetType, cmd) Then
-            Cmdz = [Enum].Parse(Cmdz.GetType, cmd)
-            WriteOut(DoCommand(Cmdz, aParams))
+        If [Enum].IsDefined(ConsoleCmd.GetType, cmd) Then
+            ConsoleCmd = [Enum].Parse(ConsoleCmd.GetType, cmd)
+            WriteOut(DoCommand(ConsoleCmd, aParams))
         Else
             WriteOut("ERROR - Unknown command """ & cmd & """. Use HELP to list all commands")
         End If
@@ -496,7 +496,7 @@ Partial Public Class WndPanelCommand
                 outval(1) = CByte(val(0) * 16 + val(1))
                 outval(0) = CByte(val(2) * 16 + val(3))
 
-                outval2(0) = CByte(1)
+                outval2(0) = 1
 
                 ' Both writes need ELDADEX to have been set first; the packed bytes go first, then
                 ' the single byte 1 at &H38A.
