@@ -272,7 +272,7 @@ Public Class MetarDecoder
                 Else
                     _Full = ""
                     Visibility = 0
-                    Direction = CStr(0)
+                    Direction = "0"
                     VisibilityUS = ""
                 End If
             Else
@@ -381,7 +381,7 @@ Public Class MetarDecoder
                 ss = m.Groups(Prefix & "visibilityRwyMax").Captures(i).Value
                 If ss <> "" Then
                     If sMax.IndexOf("/" & Modifier & s & "V" & ss) >= 0 Then
-                        VisibilityMax = CStr(ss)
+                        VisibilityMax = ss
                         Exit For
                     End If
                 End If
@@ -1499,35 +1499,35 @@ Public Class MetarDecoder
                 Select Case DepositDepth
                     Case "//"
                         sDepth = sDepth & Trans("unknown")
-                    Case CInt(0)
+                    Case 0
                         sDepth = sDepth & Trans("less than") & " 1mm"
                     ' 01 to 90 are millimetres. 92 to 98 step in 5 cm, so 94 gives (94 - 90) * 5 =
                     ' 20cm.
-                    Case CInt(1) To CInt(90)
+                    Case 1 To 90
                         sDepth = sDepth & DepositDepth & "mm"
-                    Case CInt(92) To CInt(98)
-                        sDepth = sDepth & CDbl((CDbl(DepositDepth) - 90) * 5) & "cm"
+                    Case 92 To 98
+                        sDepth = sDepth & (CDbl(DepositDepth) - 90) * 5 & "cm"
                 End Select
 
                 sBraking = ""
                 Select Case Braking
                     Case "//"
                         sBraking &= Trans("braking action") & " " & Trans("unknown")
-                    Case CInt(0) To CInt(90)
+                    Case 0 To 90
                         ' 00 to 90 is a friction coefficient in hundredths. NumStr restores the
                         ' zero lost by CDbl, so 5 prints as "0.05" and 35 as "0.35", which is
                         ' medium.
                         sBraking += Trans("friction coefficient") & " 0." & NumStr(Braking, 2) & " - "
                         Select Case Braking
-                            Case CInt(0) To CInt(25)
+                            Case 0 To 25
                                 sBraking &= Trans("braking action") & " " & Trans("poor")
-                            Case CInt(26) To CInt(29)
+                            Case 26 To 29
                                 sBraking &= Trans("braking action") & " " & Trans("medium-poor")
-                            Case CInt(30) To CInt(35)
+                            Case 30 To 35
                                 sBraking &= Trans("braking action") & " " & Trans("medium")
-                            Case CInt(36) To CInt(39)
+                            Case 36 To 39
                                 sBraking &= Trans("braking action") & " " & Trans("medium-good")
-                            Case CInt(40) To CInt(90)
+                            Case 40 To 90
                                 sBraking &= Trans("braking action") & " " & Trans("good")
 
                         End Select
