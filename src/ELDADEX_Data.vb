@@ -514,7 +514,7 @@ Public Class ELDADEX_Data
         Else
             m = &H101 'keyup
         End If
-        Dim res As Integer = FSUIPC.SendMessage(fs.m_hWnd, m, Key, &H0)
+        FSUIPC.SendMessage(fs.m_hWnd, m, Key, &H0)
     End Sub
 
     ''' <summary>

@@ -47,13 +47,12 @@ Public Class ELDADEX_EFIS_MCP
     Public Sub SendKey(ByVal Key As Byte, ByVal IsDn As Boolean)
         'Ignore if sent from a FormLoad/Shown event offline
         If fs Is Nothing Then Exit Sub
-        Dim r As Integer
         If IsDn Then
             ' &H100 and &H101 are the Win32 WM_KEYDOWN and WM_KEYUP messages. Key is passed in
             ' wParam as the virtual key code, and lParam is 0.
-            r = FSUIPC.SendMessage(fs.m_hWnd, &H100, Key, 0)
+            FSUIPC.SendMessage(fs.m_hWnd, &H100, Key, 0)
         Else
-            r = FSUIPC.SendMessage(fs.m_hWnd, &H101, Key, 0)
+            FSUIPC.SendMessage(fs.m_hWnd, &H101, Key, 0)
         End If
     End Sub
     ''' <summary>
