@@ -11,27 +11,27 @@ Partial Public Class WndPanelELDADEXData
     ''' <summary>
     ''' Maps each field name to its row; created on first AddItem.
     ''' </summary>
-    Private lis As SortedList
+    Private FieldRows As SortedList
     '------------------------------------------------------------------------------------------
     ' Add a item to the list
     '------------------------------------------------------------------------------------------
     Public Sub AddItem(ByVal Field As String, ByVal Value As String, Optional ByVal Description As String = "")
 
-        If lis Is Nothing Then
-            lis = New SortedList
+        If FieldRows Is Nothing Then
+            FieldRows = New SortedList
         End If
 
         'Add the item if its not in
         Dim LvIt As ListViewItem
-        If lis.ContainsKey(Field) = False Then
+        If FieldRows.ContainsKey(Field) = False Then
             LvIt = lv_Data.Items.Add(Field)
             LvIt.SubItems.Add(Value)
             LvIt.Tag = Description
-            lis.Add(Field, LvIt)
+            FieldRows.Add(Field, LvIt)
         Else
             ' For a known field only the value changes; the description from the first add is
             ' kept.
-            LvIt = CType(lis.Item(Field), ListViewItem)
+            LvIt = CType(FieldRows.Item(Field), ListViewItem)
             If LvIt.SubItems(1).Text <> Value Then
                 LvIt.SubItems(1).Text = Value
             End If
@@ -44,8 +44,8 @@ Partial Public Class WndPanelELDADEXData
     Public Sub Clear()
         ' Clear both together, or AddItem would update rows no longer shown.
         lv_Data.Items.Clear()
-        If lis IsNot Nothing Then
-            lis.Clear()
+        If FieldRows IsNot Nothing Then
+            FieldRows.Clear()
         End If
     End Sub
 
